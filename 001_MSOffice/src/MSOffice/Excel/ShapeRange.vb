@@ -1,0 +1,21 @@
+Namespace MSOffice.Excel
+    ''' <summary>
+    ''' Wraps a late-bound shape range. Only Application is exposed, and it is wrapped when not
+    ''' null.
+    ''' </summary>
+    Public Class ShapeRange
+        Inherits ComObject
+
+        Friend Sub New(shaperange As Object)
+            MyBase.New(shaperange)
+        End Sub
+
+        Public ReadOnly Property Application As Application
+            Get
+                Dim o = Tag.Application
+                If (o Is Nothing) Then Return Nothing
+                Return New Application(o)
+            End Get
+        End Property
+    End Class
+End Namespace

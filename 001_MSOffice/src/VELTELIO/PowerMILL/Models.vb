@@ -1,0 +1,64 @@
+Imports System
+Imports System.Text.RegularExpressions
+Namespace VELTELIO.PowerMILL
+    Public Class Models
+        Dim _pmapp As Object
+        Dim _Models As Object
+
+        Friend Sub New(ByVal _application As Object)
+            _pmapp = _application
+            _Models = _application.Project.Models
+        End Sub
+
+
+        Public ReadOnly Property Count() As Integer
+            Get
+                Count = _Models.Count
+            End Get
+        End Property
+
+        Default Public ReadOnly Property Item(ByVal index As Integer) As Model
+            Get
+                Item = New Model(_pmapp, _Models.Item(index))
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Always returns six values. They stay zero when the reply has fewer than six numbers, or
+        ''' when any step throws, since the exception is swallowed.
+        ''' </summary>
+        Public Function AskModelSize() As Double()
+            AskModelSize = New Double(5) {}
+            Try
+                Dim message As Object = Nothing
+                _pmapp.DoCommandEx("SIZE MODEL", message)
+                ' Matches signed integers and decimals, for example "-12", "3.5" and "-.25".
+                Dim rx As New Regex("-?\d+\.?\d*|-?\.\d+")
+                Dim value As MatchCollection = rx.Matches(message)
+                ' Only the first six numbers are used, in the order they appear in the reply. Each
+                ' match string is converted implicitly to Double.
+                If value.Count >= 6 Then
+                    AskModelSize(0) = value.Item(0).Value
+                    AskModelSize(1) = value.Item(1).Value
+                    AskModelSize(2) = value.Item(2).Value
+                    AskModelSize(3) = value.Item(3).Value
+                    AskModelSize(4) = value.Item(4).Value
+                    AskModelSize(5) = value.Item(5).Value
+                Else
+                    MsgBox("取模型尺寸错误")
+                End If
+            Catch e As Exception
+
+            End Try
+        End Function
+
+        Public Function AskObject() As Object
+            AskObject = _Models
+        End Function
+
+        Public Function AskParentObject() As Object
+            AskParentObject = _pmapp
+        End Function
+
+    End Class
+End Namespace
