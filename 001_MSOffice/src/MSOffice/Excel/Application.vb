@@ -140,13 +140,13 @@ Public Class Application
     End Property
 
     ''' <summary>
-    ''' Holds only worksheets, but it is exposed through the same Sheets wrapper as Sheets.
+    ''' Holds only worksheets, exposed through the Worksheets wrapper, which also prints them.
     ''' </summary>
-    Public ReadOnly Property Worksheets As Sheets
+    Public ReadOnly Property Worksheets As Worksheets
         Get
             Dim worksheetsObj As Object = Me.Tag.Worksheets
             If worksheetsObj Is Nothing Then Return Nothing
-            Return New Sheets(worksheetsObj)
+            Return New Worksheets(worksheetsObj)
         End Get
     End Property
 

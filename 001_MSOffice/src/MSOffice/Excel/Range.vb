@@ -44,10 +44,24 @@ Public Class Range
         End Get
     End Property
 
+    Public ReadOnly Property Areas As Areas
+        Get
+            Dim o As Object = Tag.Areas
+            Return If(o Is Nothing, Nothing, New Areas(o))
+        End Get
+    End Property
+
     Public ReadOnly Property Cells As Range
         Get
             Dim o As Object = Tag.Cells
             Return If(o Is Nothing, Nothing, New Global.MSOffice.Excel.Range(o))
+        End Get
+    End Property
+
+    Public ReadOnly Property Characters(start As Integer, length As Integer) As Characters
+        Get
+            Dim o As Object = Tag.Characters(start, length)
+            Return If(o Is Nothing, Nothing, New Characters(o))
         End Get
     End Property
 

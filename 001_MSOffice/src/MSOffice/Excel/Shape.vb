@@ -1,6 +1,6 @@
 Namespace MSOffice.Excel
     ''' <summary>
-    ''' Wraps a late-bound shape. Only Application is exposed, and it is wrapped when not null.
+    ''' Wraps a late-bound shape. Application and Nodes are exposed, each wrapped when not null.
     ''' </summary>
     Public Class Shape
         Inherits ComObject
@@ -14,6 +14,14 @@ Namespace MSOffice.Excel
                 Dim o = Tag.Application
                 If (o Is Nothing) Then Return Nothing
                 Return New Application(o)
+            End Get
+        End Property
+
+        Public ReadOnly Property Nodes As ShapeNodes
+            Get
+                Dim o = Tag.Nodes
+                If (o Is Nothing) Then Return Nothing
+                Return New ShapeNodes(o)
             End Get
         End Property
     End Class

@@ -99,11 +99,11 @@ Namespace MSOffice.Excel
             End Set
         End Property
 
-        Public ReadOnly Property Worksheets As Sheets
+        Public ReadOnly Property Worksheets As Worksheets
             Get
                 Dim o = Tag.Worksheets
                 If (o Is Nothing) Then Return Nothing
-                Return New Sheets(o)
+                Return New Worksheets(o)
             End Get
         End Property
 

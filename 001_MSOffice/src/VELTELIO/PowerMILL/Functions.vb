@@ -2,7 +2,7 @@ Namespace VELTELIO.PowerMILL
 #Region "Application Class"
 	Public Class Application
 		Private _application As Object
-		Friend Sub New()
+		Public Sub New()
 			_application = Nothing
 		End Sub
 		Friend Sub New(ByVal _app As Object)

@@ -222,4 +222,67 @@ Public Class ToolpathStats
 
 End Class
 
+Public Class Tool
+
+ Private _pmapp As Object
+ Private _Tool As Object
+
+ Friend Sub New(ByVal _application As Object, ByVal Tool_object As Object)
+  _pmapp = _application
+  _Tool = Tool_object
+
+ End Sub
+
+ Public Function AskObject() As Object
+  AskObject = _Tool
+ End Function
+
+ Public Function AskParentObject() As Object
+  AskParentObject = _pmapp
+ End Function
+
+End Class
+
+Public Class Workplane
+
+ Private _pmapp As Object
+ Private _Workplane As Object
+
+ Friend Sub New(ByVal _application As Object, ByVal Workplane_object As Object)
+  _pmapp = _application
+  _Workplane = Workplane_object
+
+ End Sub
+
+ Public Function AskObject() As Object
+  AskObject = _Workplane
+ End Function
+
+ Public Function AskParentObject() As Object
+  AskParentObject = _pmapp
+ End Function
+
+End Class
+
+Public Class ToolpathFeedRate
+
+ Private _pmapp As Object
+ Private _ToolpathFeedRate As Object
+
+ Friend Sub New(ByVal _application As Object, ByVal ToolpathFeedRate_object As Object)
+  _pmapp = _application
+  _ToolpathFeedRate = ToolpathFeedRate_object
+
+ End Sub
+
+ Public Function AskObject() As Object
+  AskObject = _ToolpathFeedRate
+ End Function
+
+ Public Function AskParentObject() As Object
+  AskParentObject = _pmapp
+ End Function
+
+End Class
+
 End Namespace

@@ -1,0 +1,144 @@
+Namespace MSOffice.Excel
+
+    Public Enum XlSheetType
+        xlChart = -4109
+        xlDialogSheet = -4116
+        xlExcel4IntlMacroSheet = 4
+        xlExcel4MacroSheet = 3
+        xlWorksheet = -4167
+    End Enum
+
+    Public Enum XlSheetVisibility
+        xlSheetHidden = 0
+        xlSheetVeryHidden = 2
+        xlSheetVisible = -1
+    End Enum
+
+    Public Enum XlBackground
+        xlBackgroundAutomatic = -4105
+        xlBackgroundOpaque = 3
+        xlBackgroundTransparent = 2
+    End Enum
+
+    Public Enum XlThemeColor
+        xlThemeColorDark1 = 1
+        xlThemeColorLight1 = 2
+        xlThemeColorDark2 = 3
+        xlThemeColorLight2 = 4
+        xlThemeColorAccent1 = 5
+        xlThemeColorAccent2 = 6
+        xlThemeColorAccent3 = 7
+        xlThemeColorAccent4 = 8
+        xlThemeColorAccent5 = 9
+        xlThemeColorAccent6 = 10
+        xlThemeColorHyperlink = 11
+        xlThemeColorFollowedHyperlink = 12
+    End Enum
+
+    Public Enum XlThemeFont
+        xlThemeFontNone = 0
+        xlThemeFontMajor = 1
+        xlThemeFontMinor = 2
+    End Enum
+
+    Public Enum XlUnderlineStyle
+        xlUnderlineStyleDouble = -4119
+        xlUnderlineStyleDoubleAccounting = 5
+        xlUnderlineStyleNone = -4142
+        xlUnderlineStyleSingle = 2
+        xlUnderlineStyleSingleAccounting = 4
+    End Enum
+
+    Public Enum XlFileFormat
+        xlAddIn = 18
+        xlAddIn8 = 18
+        xlCSV = 6
+        xlCSVMac = 22
+        xlCSVMSDOS = 24
+        xlCSVWindows = 23
+        xlCurrentPlatformText = -4158
+        xlDBF2 = 7
+        xlDBF3 = 8
+        xlDBF4 = 11
+        xlDIF = 9
+        xlExcel12 = 50
+        xlExcel2 = 16
+        xlExcel2FarEast = 27
+        xlExcel3 = 29
+        xlExcel4 = 33
+        xlExcel4Workbook = 35
+        xlExcel5 = 39
+        xlExcel7 = 39
+        xlExcel8 = 56
+        xlExcel9795 = 43
+        xlHtml = 44
+        xlIntlAddIn = 26
+        xlIntlMacro = 25
+        xlOpenDocumentSpreadsheet = 60
+        xlOpenXMLAddIn = 55
+        xlOpenXMLTemplate = 54
+        xlOpenXMLTemplateMacroEnabled = 53
+        xlOpenXMLWorkbook = 51
+        xlOpenXMLWorkbookMacroEnabled = 52
+        xlSYLK = 2
+        xlTemplate = 17
+        xlTemplate8 = 17
+        xlTextMac = 19
+        xlTextMSDOS = 21
+        xlTextPrinter = 36
+        xlTextWindows = 20
+        xlUnicodeText = 42
+        xlWebArchive = 45
+        xlWJ2WD1 = 14
+        xlWJ3 = 40
+        xlWJ3FJ3 = 41
+        xlWK1 = 5
+        xlWK1ALL = 31
+        xlWK1FMT = 30
+        xlWK3 = 15
+        xlWK3FM3 = 32
+        xlWK4 = 38
+        xlWKS = 4
+        xlWorkbookDefault = 51
+        xlWorkbookNormal = -4143
+        xlWorks2FarEast = 28
+        xlWQ1 = 34
+        xlXMLSpreadsheet = 46
+    End Enum
+
+    Public Enum XlRangeValueDataType
+        xlRangeValueDefault = 10
+        xlRangeValueXMLSpreadsheet = 11
+        xlRangeValueMSPersistXML = 12
+    End Enum
+
+    Public Enum XlInsertShiftDirection
+        xlShiftDown = -4121
+        xlShiftToRight = -4161
+    End Enum
+
+    Public Enum XlInsertFormatOrigin
+        xlFormatFromLeftOrAbove = 0
+        xlFormatFromRightOrBelow = 1
+    End Enum
+
+    Public Enum XlWBATemplate
+        xlWBATChart = -4109
+        xlWBATExcel4IntlMacroSheet = 4
+        xlWBATExcel4MacroSheet = 3
+        xlWBATWorksheet = -4167
+    End Enum
+
+    Public Enum XlPlatform
+        xlMacintosh = 1
+        xlMSDOS = 3
+        xlWindows = 2
+    End Enum
+
+    Public Enum XlCorruptLoad
+        xlNormalLoad = 0
+        xlRepairFile = 1
+        xlExtractData = 2
+    End Enum
+
+End Namespace
