@@ -28,7 +28,8 @@ Namespace VELTELIO.PowerMILL
         ''' when any step throws, since the exception is swallowed.
         ''' </summary>
         Public Function AskModelSize() As Double()
-            AskModelSize = New Double(5) {}
+            Dim size(5) As Double
+            AskModelSize = size
             Try
                 Dim message As Object = Nothing
                 _pmapp.DoCommandEx("SIZE MODEL", message)
@@ -38,12 +39,12 @@ Namespace VELTELIO.PowerMILL
                 ' Only the first six numbers are used, in the order they appear in the reply. Each
                 ' match string is converted implicitly to Double.
                 If value.Count >= 6 Then
-                    AskModelSize(0) = value.Item(0).Value
-                    AskModelSize(1) = value.Item(1).Value
-                    AskModelSize(2) = value.Item(2).Value
-                    AskModelSize(3) = value.Item(3).Value
-                    AskModelSize(4) = value.Item(4).Value
-                    AskModelSize(5) = value.Item(5).Value
+                    size(0) = value.Item(0).Value
+                    size(1) = value.Item(1).Value
+                    size(2) = value.Item(2).Value
+                    size(3) = value.Item(3).Value
+                    size(4) = value.Item(4).Value
+                    size(5) = value.Item(5).Value
                 Else
                     MsgBox("取模型尺寸错误")
                 End If

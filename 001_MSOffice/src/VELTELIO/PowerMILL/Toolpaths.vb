@@ -72,13 +72,14 @@ Namespace VELTELIO.PowerMILL
         End Function
 
         ''' <summary>
-        ''' On an empty collection ReDim(-1) yields a zero-length array, not Nothing.
+        ''' On an empty collection the bound -1 yields a zero-length array, not Nothing.
         ''' </summary>
         Public Function ToArry() As Toolpath()
-            ReDim ToArry(_toolpaths.Count - 1)
+            Dim result(_toolpaths.Count - 1) As Toolpath
             For i As Integer = 0 To _toolpaths.Count - 1
-                ToArry(i) = New Toolpath(_pmapp, _toolpaths.Item(i))
+                result(i) = New Toolpath(_pmapp, _toolpaths.Item(i))
             Next
+            Return result
         End Function
 
 

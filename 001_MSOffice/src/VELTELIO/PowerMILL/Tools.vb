@@ -52,10 +52,11 @@ Namespace VELTELIO.PowerMILL
         ''' An empty collection gives a zero-length array.
         ''' </summary>
         Public Function ToArry() As Tool()
-            ReDim ToArry(_tools.Count - 1)
+            Dim result(_tools.Count - 1) As Tool
             For i As Integer = 0 To _tools.Count - 1
-                ToArry(i) = New Tool(_pmapp, _tools.Item(i))
+                result(i) = New Tool(_pmapp, _tools.Item(i))
             Next
+            Return result
         End Function
 
         Public Function AskObject() As Object
