@@ -2,7 +2,7 @@ using PK;
 
 namespace NXPK
 {
-    public class PKObject
+    public partial class PKObject
     {
         #region Properties
 
