@@ -7,10 +7,10 @@ using Xunit;
 
 public class NXPKTests
 {
-    static readonly Point3D Origin = new Point3D(1, 2, 3);
-    static readonly Vector3D Z = new Vector3D(0, 0, 1), X = new Vector3D(1, 0, 0);
+    internal static readonly Point3D Origin = new Point3D(1, 2, 3);
+    internal static readonly Vector3D Z = new Vector3D(0, 0, 1), X = new Vector3D(1, 0, 0);
 
-    static Cylinder MakeCylinder(double radius) =>
+    internal static Cylinder MakeCylinder(double radius) =>
         Cylinder.Create(new CylinderSf { Point = Origin, Normal = Z, ReferenceDirection = X, Radius = radius });
 
     [Fact]

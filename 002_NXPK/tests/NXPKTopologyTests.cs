@@ -1,0 +1,131 @@
+using System.Linq;
+using NXPK;
+using PK;
+using Xunit;
+using static NXPKTests;
+
+public class NXPKTopologyTests
+{
+    [Fact]
+    public void N4_MakersBuildBodiesOnTheirSurfaces()
+    {
+        var cylinder = MakeCylinder(2);
+        var body = cylinder.MakeSolidBody(-1, 4);
+        Assert.Equal(new[] { body.FirstFace }, cylinder.Faces);
+        Assert.Equal(body, cylinder.Part);
+        var ends = body.Faces.Skip(1).Select(face => Assert.IsType<Plane>(face.Surface).Ask()).ToArray();
+        Assert.Equal((Origin.Z - 1, -1.0, Origin.Z + 4, 1.0), (ends[0].Point.Z, ends[0].Normal.Z, ends[1].Point.Z, ends[1].Normal.Z));
+
+        var cone = Cone.Create(new ConeSf { Point = Origin, Normal = Z, ReferenceDirection = X, Radius = 1, SemiAngle = 0.25 });
+        Assert.Equal(0.25, Assert.IsType<Cone>(cone.MakeSolidBody(0, 2).FirstFace.Surface).Ask().SemiAngle);
+        var sphere = Sphere.Create(new SphereSf { Point = Origin, Normal = Z, ReferenceDirection = X, Radius = 3 }).MakeSolidBody();
+        Assert.Equal(3.0, Assert.IsType<Sphere>(Assert.Single(sphere.Faces).Surface).Ask().Radius);
+        var torus = Torus.Create(new TorusSf { Point = Origin, Normal = Z, ReferenceDirection = X, MajorRadius = 4, MinorRadius = 1 }).MakeSolidBody();
+        Assert.Equal(1.0, Assert.IsType<Torus>(Assert.Single(torus.Faces).Surface).Ask().MinorRadius);
+        Assert.Empty(torus.Edges);
+
+        var point = Point.CreatepPoint(new Point3D(7, 8, 9));
+        var minimum = point.MakeMinimumBody();
+        var vertex = Assert.Single(minimum.Vertices);
+        Assert.Equal((vertex, minimum), (point.Vertex, point.Part));
+        Assert.Equal(9.0, vertex.Point.Coordinates.Z);
+    }
+
+    [Fact]
+    public void N5_WalkACylinderBody()
+    {
+        var body = MakeCylinder(2).MakeSolidBody(0, 5);
+        Face side = body.FirstFace, bottom = side.Next, top = bottom.Next;
+        Assert.Null(top.Next);
+        Assert.Equal(new[] { side, bottom, top }, body.Faces);
+        Assert.Equal((2, 4, 4, 2, 1), (body.Edges.Length, body.Loops.Length, body.Fins.Length, body.Regions.Length, body.Shells.Length));
+
+        Assert.Equal(new[] { bottom, top }, side.AskFacesAdjacent(false));
+        Assert.Equal(new[] { side }, Face.AskFacesAdjacent(new[] { top, bottom }, true));
+        var edge = Assert.Single(side.FindCommonEdges(top));
+        Assert.Equal((body.FirstEdge.Next, body), (edge, edge.Body));
+        Assert.Equal(new[] { side, top }, edge.Faces);
+        Assert.Equal(new[] { edge }, top.FindOuterLoop().Edges);
+        Assert.Equal(LoopType.Outer, top.FirstLoop.Type);
+        Assert.Equal((LoopType.Winding, (Loop)null), (side.FirstLoop.Type, side.FindOuterLoop()));
+
+        Assert.Equal(Edge.EdgeConvexity.Convex, edge.AskConvexity());
+        var type = edge.AskType();
+        Assert.Equal((Edge.VertexTypes.Ring, Enclosure.On, Edge.FinTypes.Normal), (type.VertexType, type.Enclosure, type.FinType));
+
+        Assert.IsType<Body>((Topol)(TOPOL_t)body.Tag);
+        Assert.IsType<Face>((Topol)(TOPOL_t)side.Tag);
+        Assert.IsType<Edge>((Topol)(TOPOL_t)edge.Tag);
+        Assert.IsType<Loop>((Topol)(TOPOL_t)side.FirstLoop.Tag);
+        Assert.IsType<Fin>((Topol)(TOPOL_t)edge.Fins[0].Tag);
+        Assert.IsType<Shell>((Topol)(TOPOL_t)body.Shells[0].Tag);
+        Assert.IsType<Region>((Topol)(TOPOL_t)body.Regions[0].Tag);
+    }
+
+    [Fact]
+    public void ConeEdgesAreConvexAndAnIntervalReachingTheApexIsRefused()
+    {
+        var cone = Cone.Create(new ConeSf { Point = Origin, Normal = Z, ReferenceDirection = X, Radius = 1, SemiAngle = System.Math.PI / 4 });
+        Assert.All(cone.MakeSolidBody(-0.5, 1).Edges, edge => Assert.Equal(Edge.EdgeConvexity.Convex, edge.AskConvexity()));
+        Assert.Equal((int)ERROR.code_t.bad_value, Assert.Throws<PKException>(() => cone.MakeSolidBody(-1, 1)).ErrorCode);
+        Assert.Equal((int)ERROR.code_t.bad_value, Assert.Throws<PKException>(() => MakeCylinder(1).MakeSolidBody(2, 1)).ErrorCode);
+    }
+
+    [Fact]
+    public void EdgeVerticesDropTheNullEndsOfARing()
+    {
+        Assert.Empty(MakeCylinder(1).MakeSolidBody(0, 1).FirstEdge.Vertices);
+    }
+
+    [Fact]
+    public void FaceShellsGiveOneShellWhenBothSidesAreInIt()
+    {
+        var body = MakeCylinder(1).MakeSolidBody(0, 1);
+        Assert.Equal(body.Shells, body.FirstFace.Shells);
+    }
+
+    [Fact]
+    public void LoopTypeReadsUnknownWhenTheKernelGivesNoLoopType()
+    {
+        Loop notALoop = (LOOP_t)MakeCylinder(1).MakeSolidBody(0, 1).FirstFace.Tag;
+        Assert.Equal(LoopType.Unknown, notALoop.Type);
+    }
+
+    [Fact]
+    public void ABodyWithNoFacesGivesEmptyArrays()
+    {
+        var minimum = Point.CreatepPoint(Origin).MakeMinimumBody();
+        Assert.Empty(minimum.Faces);
+        Assert.Empty(minimum.Edges);
+        Assert.Empty(minimum.Loops);
+        Assert.Null(minimum.FirstFace);
+        var vertex = minimum.Vertices[0];
+        vertex.Precision = 1e-6;
+        Assert.Equal(1e-6, vertex.Precision);
+        Assert.Equal(minimum.Shells, vertex.Shells);
+    }
+
+    [Fact]
+    public void ACopiedBodyHasItsOwnTopologyAndGeometry()
+    {
+        var body = MakeCylinder(2).MakeSolidBody(0, 3);
+        Body copy = (BODY_t)body.Copy().Tag;
+        Assert.Equal(3, copy.Faces.Length);
+        Assert.Empty(copy.Faces.Select(face => face.Tag).Intersect(body.Faces.Select(face => face.Tag)));
+        var side = Assert.IsType<Cylinder>(copy.FirstFace.Surface);
+        Assert.NotEqual(body.FirstFace.Surface, side);
+        Assert.Equal((2.0, copy), (side.Ask().Radius, side.Part));
+        Assert.Equal(copy, copy.FirstEdge.Faces[1].Body);
+    }
+
+    [Fact]
+    public void SweptAndRevolveReadBackTheProfileCurve()
+    {
+        var ring = MakeCylinder(1).MakeSolidBody(0, 1).FirstEdge.Curve;
+        Assert.Equal(CLASS_t.circle, ring.Class);
+        var swept = Swept.Create(new SweptSf { Curve = ring, Drection = Z }).Ask();
+        var revolve = Revolve.Create(new RevolveSf { Curve = ring, Point = new Point3D(5, 0, 0), Normal = new Vector3D(0, 1, 0) }).Ask();
+        Assert.Equal((ring, 1.0), (swept.Curve, swept.Drection.Z));
+        Assert.Equal((ring, 5.0, 1.0), (revolve.Curve, revolve.Point.X, revolve.Normal.Y));
+    }
+}
