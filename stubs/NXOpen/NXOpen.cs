@@ -4,6 +4,7 @@
 // stand on.
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using System.Runtime.InteropServices;
 
 namespace NXOpen
@@ -67,7 +68,8 @@ namespace NXOpen.Utilities
         }
 
         /// <summary>
-        /// The NX object of a kernel body, made on the first call.
+        /// The NX object of a kernel body, made on the first call together with the objects of the
+        /// body's faces and edges, as NX gives each of them one.
         /// </summary>
         public static Tag CreateObjFromPsTag(int psBody)
         {
@@ -75,15 +77,33 @@ namespace NXOpen.Utilities
             if (PK_ENTITY_ask_class(psBody, out psClass) != 0 || psClass != PsClassBody)
                 throw new NXException($"Kernel tag {psBody} is not a body");
             var tag = AskObjectOfPsTag(psBody);
-            return tag != Tag.Null ? tag : Add(psBody);
+            if (tag != Tag.Null) return tag;
+            tag = Add(psBody);
+            PK_BODY_ask_faces(psBody, out var nFaces, out var faces);
+            PK_BODY_ask_edges(psBody, out var nEdges, out var edges);
+            foreach (var psTopol in TakeKernelArray(nFaces, faces).Concat(TakeKernelArray(nEdges, edges)))
+                Add(psTopol);
+            return tag;
         }
 
         /// <summary>
-        /// A new kernel curve trimmed to an NX curve or edge.
+        /// A new kernel curve trimmed to an NX curve or edge. The stand-in holds no NX curves, and its
+        /// edges are closed rings, so the curve of an edge is a copy of its whole curve.
         /// </summary>
         public static int CreatePsTrimmedCurve(Tag curveOrEdge)
         {
-            throw new NXException($"Object {Find(curveOrEdge).Tag} has no curve");
+            int psTag = Find(curveOrEdge).PsTag, curve, copy;
+            if (PK_EDGE_ask_curve(psTag, out curve) != 0 || PK_ENTITY_copy(curve, out copy) != 0)
+                throw new NXException($"Object {(uint)curveOrEdge} has no curve");
+            return copy;
+        }
+
+        private static int[] TakeKernelArray(int n, IntPtr psTags)
+        {
+            var tags = new int[n];
+            if (n > 0) Marshal.Copy(psTags, tags, 0, n);
+            PK_MEMORY_free(psTags);
+            return tags;
         }
 
         private static TaggedObject Find(Tag tag)
@@ -104,5 +124,15 @@ namespace NXOpen.Utilities
 
         [DllImport("pskernel.dll", CallingConvention = CallingConvention.Cdecl)]
         private static extern int PK_ENTITY_ask_class(int entity, out int psClass);
+        [DllImport("pskernel.dll", CallingConvention = CallingConvention.Cdecl)]
+        private static extern int PK_ENTITY_copy(int entity, out int copy);
+        [DllImport("pskernel.dll", CallingConvention = CallingConvention.Cdecl)]
+        private static extern int PK_EDGE_ask_curve(int edge, out int curve);
+        [DllImport("pskernel.dll", CallingConvention = CallingConvention.Cdecl)]
+        private static extern int PK_BODY_ask_faces(int body, out int n, out IntPtr faces);
+        [DllImport("pskernel.dll", CallingConvention = CallingConvention.Cdecl)]
+        private static extern int PK_BODY_ask_edges(int body, out int n, out IntPtr edges);
+        [DllImport("pskernel.dll", CallingConvention = CallingConvention.Cdecl)]
+        private static extern int PK_MEMORY_free(IntPtr pointer);
     }
 }
