@@ -325,15 +325,15 @@ Public Class Font
     End Property
 
     ''' <summary>
-    ''' The COM value and the .NET colour pass through as one raw integer. The getter uses FromArgb
-    ''' and the setter uses ToArgb, and no channel reordering is done here.
+    ''' The COM value is an OLE colour, red + 256 * green + 65536 * blue; ColorTranslator converts it
+    ''' both ways.
     ''' </summary>
     Public Property Color As System.Drawing.Color
         Get
-            Return Drawing.Color.FromArgb(Tag.Color)
+            Return Drawing.ColorTranslator.FromOle(Tag.Color)
         End Get
         Set(value As System.Drawing.Color)
-            Tag.Color = value.ToArgb
+            Tag.Color = Drawing.ColorTranslator.ToOle(value)
         End Set
     End Property
 
@@ -474,15 +474,14 @@ Public Class Tab
     End Property
 
     ''' <summary>
-    ''' This uses the same raw integer pass-through as Font.Color. No channel conversion is done.
+    ''' This uses the same OLE colour conversion as Font.Color.
     ''' </summary>
     Public Property Color As System.Drawing.Color
         Get
-            Return Drawing.Color.FromArgb(Tag.Color)
+            Return Drawing.ColorTranslator.FromOle(Tag.Color)
         End Get
         Set(value As System.Drawing.Color)
-            ' ToArgb includes the alpha byte in the integer that is sent.
-            Tag.Color = value.ToArgb
+            Tag.Color = Drawing.ColorTranslator.ToOle(value)
         End Set
     End Property
 
