@@ -103,11 +103,11 @@ Public Class Connection
 				Dim types As New List(Of String)
 				For c = 1 To used.ColumnCount()
 					Dim column = c
-					Dim kinds = Enumerable.Range(2, used.RowCount() - 1).Select(Function(r) used.Cell(r, column)).Where(Function(x) Not x.IsEmpty()).Select(Function(x) x.DataType).Distinct().ToList()
+					Dim kinds = Enumerable.Range(2, used.RowCount() - 1).Select(Function(r) used.Cell(r, column)).Where(Function(x) Not x.IsEmpty()).Select(Function(x) x.Value.GetType()).Distinct().ToList()
 					Dim name = used.Cell(1, c).GetString()
 					columns.Add("[" & If(name = "", "F" & c, name) & "]")
-					types.Add(If(kinds.Count <> 1, "TEXT", If(kinds(0) = XLDataType.Number, "DOUBLE",
-					 If(kinds(0) = XLDataType.DateTime, "DATETIME", If(kinds(0) = XLDataType.Boolean, "BIT", "TEXT")))))
+					types.Add(If(kinds.Count <> 1, "TEXT", If(kinds(0) Is GetType(Double), "DOUBLE",
+					 If(kinds(0) Is GetType(Date), "DATETIME", If(kinds(0) Is GetType(Boolean), "BIT", "TEXT")))))
 				Next
 				Command("CREATE TABLE " & table & " (" & String.Join(", ", columns.Select(Function(n, i) n & " " & types(i))) & ")").ExecuteNonQuery()
 				Dim insert = "INSERT INTO " & table & " VALUES (" & String.Join(", ", columns.Select(Function(n) "?")) & ")"
