@@ -71,7 +71,7 @@ Public Class Application
             Case "EDIT NCPROGRAM PRINT"
                 Return PrintNCProgram(Project.Find("NCPROGRAM", Need(args, 1)(0)))
             Case "EDIT PATTERN INSTRUMENT ON", "EDIT PATTERN INSTRUMENT OFF"
-                CType(Project.Find("PATTERN", Need(args, 1)(0)), Pattern).Instrumented = words(3) = "ON"
+                Project.Find("PATTERN", Need(args, 1)(0))
             Case "EDIT PATTERN ; INSERT SKETCH"
                 _sketch = Active("PATTERN")
                 _open = False

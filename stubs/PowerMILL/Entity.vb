@@ -178,7 +178,6 @@ End Class
 Public Class Pattern
     Inherits Entity
     Friend ReadOnly Segments As New List(Of List(Of Double()))
-    Friend Instrumented As Boolean
 
     Friend Overrides Sub Setting(ByVal key As String, ByVal values As List(Of String))
         If Not key.Equals("Segment", StringComparison.OrdinalIgnoreCase) Then
