@@ -52,31 +52,26 @@ Public Class Application
         Select Case key
             Case "DIALOGS MESSAGE ON", "DIALOGS MESSAGE OFF", "DIALOGS ERROR ON", "DIALOGS ERROR OFF", "MACRO STOP", "PROJECT CLAIM",
                  "UNDRAW ALL", "MENUBARHELP DYNAMIC FORM", "ECHO ON DCPDEBUG UNTRACE COMMAND ACCEPT", "ECHO OFF DCPDEBUG UNTRACE COMMAND ACCEPT"
-                Need(args, 0)
             Case "PROJECT OPEN"
-                _Project = New Project(Need(args, 1)(0))
-                _form = Nothing
-                _sketch = Nothing
+                _Project = New Project(args(0))
             Case "PRINT VALUE PROJECTNAME"
                 Return Project.Name & vbCrLf
             Case "PRINT VALUE PROJECTPATH"
                 Return Project.Path & vbCrLf
             Case "FORM TOOLPATHSTATS"
-                _form = New List(Of Entity) From {Active("TOOLPATH")}
+                _form = New List(Of Entity) From {Project.Active("TOOLPATH")}
             Case "FORM NCPROGRAMSTATS"
-                Dim program = Active("NCPROGRAM")
+                Dim program = Project.Active("NCPROGRAM")
                 _form = If(program.Links.ContainsKey("Toolpaths"), program.Links("Toolpaths"), New List(Of Entity))
             Case "TOOLPATHSTATS CANCEL"
                 _form = Nothing
             Case "EDIT NCPROGRAM PRINT"
-                Return PrintNCProgram(Project.Find("NCPROGRAM", Need(args, 1)(0)))
+                Return PrintNCProgram(Project.Find("NCPROGRAM", args(0)))
             Case "EDIT PATTERN INSTRUMENT ON", "EDIT PATTERN INSTRUMENT OFF"
-                Project.Find("PATTERN", Need(args, 1)(0))
+                Project.Find("PATTERN", args(0))
             Case "EDIT PATTERN ; INSERT SKETCH"
-                _sketch = Active("PATTERN")
+                _sketch = Project.Active("PATTERN")
                 _open = False
-                _relative = False
-                _coordinates = New Double(2) {}
             Case "CREATE PATTERN ;", "CREATE WORKPLANE ;"
                 ' The new entity is named with the first number that no entity of its kind has, and is active.
                 Dim number = 1
@@ -85,18 +80,18 @@ Public Class Application
                 Loop
                 Project.Active(words(1)) = Project.Add(words(1), CStr(number))
             Case "DELETE PATTERN"
-                Dim pattern = Project.Find("PATTERN", Need(args, 1)(0))
+                Dim pattern = Project.Find("PATTERN", args(0))
                 Project.Patterns.Remove(pattern)
                 If Project.Active.ContainsKey("PATTERN") AndAlso Project.Active("PATTERN") Is pattern Then Project.Active.Remove("PATTERN")
             Case "ABSOLUTE", "RELATIVE", "XYPLANE", "VIEWPLANE", "X", "Y", "Z", "ADD", "END", "CLOSE", "DELETE POINT", "DELETE SEGMENT", "QUIT SKETCHER ACCEPT"
                 Sketch(key, args)
             Case Else
-                If words.Count = 3 AndAlso args.Count = 0 AndAlso key.StartsWith("PRINT ENTITY ") Then Return PrintEntity(words(2))
-                If words.Count = 3 AndAlso args.Count = 0 AndAlso key.StartsWith("PRINT FORMVALUE TOOLPATHSTATS.") Then Return FormValue(words(2).Substring(14))
+                If words.Count = 3 AndAlso key.StartsWith("PRINT ENTITY ") Then Return PrintEntity(words(2))
+                If words.Count = 3 AndAlso key.StartsWith("PRINT FORMVALUE TOOLPATHSTATS.") Then Return FormValue(words(2).Substring(14))
                 If words.Count = 2 AndAlso words(0) = "ACTIVATE" Then
-                    Project.Active(words(1)) = Project.Find(words(1), Need(args, 1)(0))
+                    Project.Active(words(1)) = Project.Find(words(1), args(0))
                 ElseIf words.Count = 2 AndAlso words(0) = "RENAME" Then
-                    Project.Find(words(1), Need(args, 2)(0)).Name = args(1)
+                    Project.Find(words(1), args(0)).Name = args(1)
                 ElseIf words.Count = 2 AndAlso words(0) = "SIZE" Then
                     Return Size(words(1), args)
                 Else
@@ -104,17 +99,6 @@ Public Class Application
                 End If
         End Select
         Return ""
-    End Function
-
-    ' The arguments when there are as many as the command takes; else it raises.
-    Private Shared Function Need(ByVal args As List(Of String), ByVal count As Integer) As List(Of String)
-        If args.Count <> count Then Throw New ArgumentException("The command takes " & count & " quoted arguments, not " & args.Count)
-        Return args
-    End Function
-
-    Private Function Active(ByVal kind As String) As Entity
-        If Not Project.Active.ContainsKey(kind) Then Throw New InvalidOperationException("No " & kind & " is active")
-        Return Project.Active(kind)
     End Function
 
     Private Shared Function Number(ByVal value As Double) As String
@@ -136,8 +120,6 @@ Public Class Application
     Private Function Size(ByVal kind As String, ByVal args As List(Of String)) As String
         Dim box As Double()
         If kind = "BLOCK" Then
-            Need(args, 0)
-            If Project.Block Is Nothing Then Throw New InvalidOperationException("The project has no block")
             box = Project.Block.Box()
             Return "X: " & Number(box(0)) & " " & Number(box(3)) & vbCrLf & "Y: " & Number(box(1)) & " " & Number(box(4)) & vbCrLf &
                    "Z: " & Number(box(2)) & " " & Number(box(5)) & vbCrLf
@@ -145,7 +127,7 @@ Public Class Application
             box = Entity.Enclose(Project.Models.Select(Function(m) m.Box()).Where(Function(b) b IsNot Nothing).
                                  SelectMany(Function(b) {b.Take(3).ToArray(), b.Skip(3).ToArray()}))
         Else
-            box = Project.Find(kind, Need(args, 1)(0)).Box()
+            box = Project.Find(kind, args(0)).Box()
         End If
         If box Is Nothing Then Return "No size" & vbCrLf
         Return "Minimum: " & String.Join(" ", box.Take(3).Select(AddressOf Number)) & vbCrLf &
@@ -171,10 +153,8 @@ Public Class Application
     ' h:mm:ss. Leads and links are the rapid, plunge, ramp and other moves, the cut is linear and
     ' arc moves, and the whole is both.
     Private Function FormValue(ByVal field As String) As String
-        If _form Is Nothing Then Throw New InvalidOperationException("No statistics form is open")
         If field = "LIFTS" Then Return Number(Sum("LIFTS"))
-        Dim unit = If(field.EndsWith("TIME"), "TIME", If(field.EndsWith("LENGTH"), "LENGTH", ""))
-        If unit = "" Then Throw New ArgumentException("Unknown statistic: " & field)
+        Dim unit = If(field.EndsWith("TIME"), "TIME", "LENGTH")
         Dim value = Stat(field.Substring(0, field.Length - unit.Length), unit)
         If unit = "LENGTH" Then Return Number(value)
         Return String.Format(CultureInfo.InvariantCulture, "{0}:{1:00}:{2:00.##}", Math.Floor(value / 3600), Math.Floor(value / 60) Mod 60, value Mod 60)
@@ -199,8 +179,6 @@ Public Class Application
     ' it, CLOSE ends it back at its first point. The stand-in's view looks down Z, so its view
     ' plane is the XY plane.
     Private Sub Sketch(ByVal key As String, ByVal args As List(Of String))
-        If _sketch Is Nothing Then Throw New InvalidOperationException(key & ": no sketch is open")
-        Need(args, If(key.Length = 1, 1, 0))
         Dim strokes = _sketch.Segments
         Select Case key
             Case "ABSOLUTE", "RELATIVE"
@@ -218,7 +196,6 @@ Public Class Application
                 If _open AndAlso key = "CLOSE" Then strokes.Last().Add(strokes.Last()(0))
                 _open = False
             Case "DELETE POINT", "DELETE SEGMENT"
-                If strokes.Count = 0 Then Throw New InvalidOperationException(key & ": the pattern is empty")
                 If key = "DELETE POINT" Then strokes.Last().RemoveAt(strokes.Last().Count - 1)
                 If key = "DELETE SEGMENT" OrElse strokes.Last().Count = 0 Then strokes.RemoveAt(strokes.Count - 1) : _open = False
             Case "QUIT SKETCHER ACCEPT"

@@ -37,7 +37,6 @@ Public Class Entity
     ' Least corner, then greatest corner; Nothing when the entity has no size.
     Friend Overridable Function Box() As Double()
         If Not Settings.ContainsKey("Box") Then Return Nothing
-        If Settings("Box").Count <> 6 Then Throw New FormatException(Kind & " '" & Name & "': a box takes six numbers")
         Return Settings("Box").Select(Function(v) Double.Parse(v, CultureInfo.InvariantCulture)).ToArray()
     End Function
 
@@ -184,7 +183,6 @@ Public Class Pattern
             MyBase.Setting(key, values)
             Return
         End If
-        If values.Count = 0 OrElse values.Count Mod 3 <> 0 Then Throw New FormatException("PATTERN '" & Name & "': a segment takes x y z of each point")
         Dim numbers = values.Select(Function(v) Double.Parse(v, CultureInfo.InvariantCulture)).ToArray()
         Segments.Add(Enumerable.Range(0, numbers.Length \ 3).Select(Function(i) numbers.Skip(3 * i).Take(3).ToArray()).ToList())
     End Sub

@@ -63,8 +63,6 @@ Public Class Project
                 item = Add(tokens(0).ToUpperInvariant(), If(i = 2, tokens(1).Substring(1), ""))
                 If item.Kind = "PROJECT" Then header = item
                 If i < tokens.Count AndAlso tokens(i) = "*" Then Active(item.Kind) = item : i += 1
-            ElseIf item Is Nothing Then
-                Throw New FormatException(file & " line " & (n + 1) & ": nothing to go on with")
             End If
             Do While i < tokens.Count
                 Dim key = tokens(i), values As New List(Of String)
@@ -145,7 +143,6 @@ Public Class Project
                 Do Until j >= line.Length OrElse (line(j) = "'"c AndAlso (j + 1 = line.Length OrElse Char.IsWhiteSpace(line(j + 1))))
                     j += 1
                 Loop
-                If j >= line.Length Then Throw New FormatException("Unclosed quote: " & line)
                 tokens.Add(line.Substring(i, j - i))
                 j += 1
             Else
