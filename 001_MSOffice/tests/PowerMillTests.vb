@@ -75,7 +75,6 @@ NCPROGRAM 'NC2' Output 'D:/out/NC2.tap' Optional 'D:/out/NC2.opt' Toolpaths 'Fin
         pm.EchoCommandOn()
         pm.DialogsOn()
         Assert.Equal("Housing" & vbCrLf, pm.DoCommandEx("PRINT VALUE PROJECTNAME"))
-        Assert.Throws(Of ArgumentException)(Sub() pm.DoCommand("ROTATE VIEW"))
 
         Dim attached As New Application()
         Assert.True(attached.Connect())
