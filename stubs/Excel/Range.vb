@@ -34,7 +34,8 @@ Public Class Range
     End Function
 
     ' Counted from the first cell: (row, column), the column also as letters; or one index, along the
-    ' rows, or in a range of rows or columns the row or column of that number.
+    ' rows, or in a range of rows or columns the row or column of that number. Set from another range,
+    ' it takes that range's value.
     Public Property Item(row As Object, Optional column As Object = Nothing) As Object
         Get
             Dim corner = First.RangeAddress.FirstAddress, last = First.RangeAddress.LastAddress
@@ -53,7 +54,7 @@ Public Class Range
             Return Block(r + i \ width, c + i Mod width, r + i \ width, c + i Mod width)
         End Get
         Set(value As Object)
-            Item(row, column).Value = If(TypeOf value Is Range, value.Value, value)
+            Item(row, column).Value = value.Value
         End Set
     End Property
 
