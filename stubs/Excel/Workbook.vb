@@ -112,21 +112,14 @@ Public Class Workbook
         Return False
     End Function
 
-    ' Locks the structure; ClosedXML raises when Unprotect is given another password.
+    ' Locks the structure, with no password when it is ""; ClosedXML raises when Unprotect is given
+    ' another password.
     Public Sub Protect(Optional password As String = "")
-        If password = "" Then
-            Xl.Protect()
-        Else
-            Xl.Protect(password)
-        End If
+        Xl.Protect(password)
     End Sub
 
     Public Sub Unprotect(Optional password As String = "")
-        If password = "" Then
-            Xl.Unprotect()
-        Else
-            Xl.Unprotect(password)
-        End If
+        Xl.Unprotect(password)
     End Sub
 
     Public Sub Save()
