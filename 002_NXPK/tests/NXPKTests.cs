@@ -26,7 +26,7 @@ public class NXPKTests
     }
 
     [Fact]
-    public void N2_PointsAndVectors()
+    public unsafe void N2_PointsAndVectors()
     {
         var coordinates = Point.CreatepPoint(new Point3D(1, -2, 3.5)).Coordinates;
         Assert.Equal((1.0, -2.0, 3.5), (coordinates.X, coordinates.Y, coordinates.Z));
@@ -39,8 +39,12 @@ public class NXPKTests
         Assert.True(new Vector3D(1e-10, 0, 0).IsZero());
         Assert.False(v.IsZero());
 
-        // A quarter turn about Z, then a move of 10 along X.
-        var turn = Transf.Create(new double[,] { { 0, -1, 0, 10 }, { 1, 0, 0, 0 }, { 0, 0, 1, 0 }, { 0, 0, 0, 1 } });
+        // A quarter turn about Z, then a move of 10 along X, as the kernel's 4x4 matrix by rows.
+        double[] matrix = { 0, -1, 0, 10, 1, 0, 0, 0, 0, 0, 1, 0, 0, 0, 0, 1 };
+        TRANSF_sf_t turnSf;
+        for (int i = 0; i < 16; i++) turnSf.matrix[i] = matrix[i];
+        TRANSF_t turn;
+        Assert.Equal(ERROR.code_t.no_errors, TRANSF.create(&turnSf, &turn));
         var moved = v.Transform(turn);
         Assert.Equal((10 - v.Y, v.X, v.Z), (moved.X, moved.Y, moved.Z));
     }
