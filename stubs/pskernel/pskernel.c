@@ -9,21 +9,19 @@
 #include <stdlib.h>
 #include <string.h>
 
-/* Codes mirrored from 002_NXPK/src/PK: ERROR.code_t and CLASS_t (PK_base_types.cs), the edge
-   codes (EDGE.cs) and LOOP.type_t (LOOP.cs). */
+/* The codes used here, mirrored from 002_NXPK/src/PK: ERROR.code_t and CLASS_t (PK_base_types.cs),
+   the edge codes (EDGE.cs) and LOOP.type_t (LOOP.cs). */
 enum {
     no_errors = 0, not_an_entity = 1, wrong_entity = 2, bad_value = 3, memory_full = 4
 };
 enum {
     PK_CLASS_partition = 4001, PK_CLASS_transf = 4002, PK_CLASS_point = 4003,
-    PK_CLASS_line = 4010, PK_CLASS_circle = 4011, PK_CLASS_icurve = 4012, PK_CLASS_spcurve = 4013,
-    PK_CLASS_fcurve = 4014,
+    PK_CLASS_line = 4010, PK_CLASS_circle = 4011,
     PK_CLASS_plane = 4020, PK_CLASS_cyl = 4021, PK_CLASS_cone = 4022, PK_CLASS_sphere = 4023,
-    PK_CLASS_torus = 4024, PK_CLASS_bsurf = 4025, PK_CLASS_blendsf = 4026, PK_CLASS_offset = 4027,
-    PK_CLASS_swept = 4028, PK_CLASS_spun = 4029, PK_CLASS_fsurf = 4030,
-    PK_CLASS_part = 4040, PK_CLASS_assembly = 4041, PK_CLASS_body = 4042, PK_CLASS_instance = 4043,
-    PK_CLASS_region = 4044, PK_CLASS_shell = 4045, PK_CLASS_face = 4046, PK_CLASS_loop = 4047,
-    PK_CLASS_fin = 4048, PK_CLASS_edge = 4049, PK_CLASS_vertex = 4050
+    PK_CLASS_torus = 4024, PK_CLASS_swept = 4028, PK_CLASS_spun = 4029,
+    PK_CLASS_part = 4040, PK_CLASS_body = 4042, PK_CLASS_region = 4044, PK_CLASS_shell = 4045,
+    PK_CLASS_face = 4046, PK_CLASS_loop = 4047, PK_CLASS_fin = 4048, PK_CLASS_edge = 4049,
+    PK_CLASS_vertex = 4050
 };
 enum {
     PK_EDGE_convexity_smooth_flat_c = 23590, PK_EDGE_convexity_smooth_convex_c = 23591,
@@ -31,9 +29,8 @@ enum {
     PK_EDGE_convexity_concave_c = 23598,
     PK_EDGE_open_c = 3650, PK_EDGE_closed_c = 3651, PK_EDGE_ring_c = 3652,
     PK_EDGE_wireframe_c = 3700, PK_EDGE_laminar_c = 3701, PK_EDGE_normal_c = 3702, PK_EDGE_general_c = 3703,
-    PK_enclosure_inside_c = 5701, PK_enclosure_outside_c = 5702, PK_enclosure_on_c = 5703,
-    PK_LOOP_type_vertex_c = 5410, PK_LOOP_type_wire_c = 5411, PK_LOOP_type_outer_c = 5412,
-    PK_LOOP_type_inner_c = 5413, PK_LOOP_type_winding_c = 5414, PK_LOOP_type_error_c = 5415
+    PK_enclosure_outside_c = 5702, PK_enclosure_on_c = 5703,
+    PK_LOOP_type_vertex_c = 5410, PK_LOOP_type_outer_c = 5412, PK_LOOP_type_winding_c = 5414
 };
 
 /* Records laid out as in 002_NXPK/src/PK/PK_sf_types.cs. */
@@ -699,24 +696,13 @@ int PK_LOOP_is_isolated(int loop, PK_LOGICAL_t *is_isolated)
     return no_errors;
 }
 
-/* The largest radius of the circles a loop runs along. */
-static double loop_radius(int loop)
-{
-    double radius = 0;
-    FOR(fin, PK_CLASS_fin, loop, BY_UP) radius = fmax(radius, E(E(E(fin)->geom)->geom)->r1);
-    return radius;
-}
-
 /* A loop without fins is a vertex loop. On a cylinder or cone face the stand-in's loops ring the
-   axis, so they wind; on a plane the loop of the largest circle encloses the others. */
+   axis, so they wind; a plane face of its bodies has one loop, its outer one. */
 static int loop_type(int loop)
 {
-    int face = E(loop)->up, surf_class = E(E(face)->geom)->cls;
+    int surf_class = E(E(E(loop)->up)->geom)->cls;
     if (!find_next(0, PK_CLASS_fin, loop, BY_UP)) return PK_LOOP_type_vertex_c;
-    if (surf_class == PK_CLASS_cyl || surf_class == PK_CLASS_cone) return PK_LOOP_type_winding_c;
-    FOR(other, PK_CLASS_loop, face, BY_UP)
-        if (loop_radius(other) > loop_radius(loop)) return PK_LOOP_type_inner_c;
-    return PK_LOOP_type_outer_c;
+    return surf_class == PK_CLASS_cyl || surf_class == PK_CLASS_cone ? PK_LOOP_type_winding_c : PK_LOOP_type_outer_c;
 }
 
 int PK_LOOP_ask_type(int loop, int *type)
@@ -798,7 +784,8 @@ int PK_EDGE_ask_type(int edge, PK_EDGE_ask_type_t *type)
     return no_errors;
 }
 
-/* The outward normal of a surface at a point on it. */
+/* The outward normal at a point of a surface that an edge bounds: a plane, or a cone or cylinder
+   (a cylinder holds semi-angle 0 in r2); the stand-in's spheres and tori have no edges. */
 static void surf_normal(int surf, const double *p, double *n)
 {
     const entity_t *s = E(surf);
@@ -807,16 +794,8 @@ static void surf_normal(int surf, const double *p, double *n)
     double along = dot(d, s->axis);
     for (int i = 0; i < 3; i++) radial[i] = d[i] - along * s->axis[i];
     double r = norm(radial);
-    for (int i = 0; i < 3; i++) {
-        radial[i] /= r;
-        switch (s->cls) {
-        case PK_CLASS_plane: n[i] = s->axis[i]; break;
-        case PK_CLASS_cyl: n[i] = radial[i]; break;
-        case PK_CLASS_cone: n[i] = cos(s->r2) * radial[i] - sin(s->r2) * s->axis[i]; break;
-        case PK_CLASS_torus: n[i] = (d[i] - s->r1 * radial[i]) / s->r2; break;
-        default: n[i] = d[i] / norm(d);
-        }
-    }
+    for (int i = 0; i < 3; i++)
+        n[i] = s->cls == PK_CLASS_plane ? s->axis[i] : cos(s->r2) * radial[i] / r - sin(s->r2) * s->axis[i];
 }
 
 /* At the point of a fin's edge at its curve's parameter 0: the outward normal of the fin's face,
