@@ -493,11 +493,9 @@ static void add_all(list_t *list, int cls, int owner, int by) { FOR(t, cls, owne
 
 static int face_of_fin(int fin) { return E(E(fin)->up)->up; }
 
-static void face_edges(int face, list_t *edges)
-{
-    FOR(loop, PK_CLASS_loop, face, BY_UP)
-        FOR(fin, PK_CLASS_fin, loop, BY_UP) add(edges, E(fin)->geom);
-}
+static void loop_edges(int loop, list_t *edges) { FOR(fin, PK_CLASS_fin, loop, BY_UP) add(edges, E(fin)->geom); }
+
+static void face_edges(int face, list_t *edges) { FOR(loop, PK_CLASS_loop, face, BY_UP) loop_edges(loop, edges); }
 
 static void edge_faces(int edge, list_t *faces) { FOR(fin, PK_CLASS_fin, edge, BY_GEOM) add(faces, face_of_fin(fin)); }
 
@@ -664,7 +662,6 @@ int PK_FACE_ask_faces_adjacent(int n_faces, const int *faces, const PK_FACE_ask_
 PART_OF(PK_LOOP_ask_body, PK_CLASS_loop)
 static void loop_fins(int loop, list_t *fins) { add_all(fins, PK_CLASS_fin, loop, BY_UP); }
 WALK(PK_LOOP_ask_fins, PK_CLASS_loop, loop_fins)
-static void loop_edges(int loop, list_t *edges) { FOR(fin, PK_CLASS_fin, loop, BY_UP) add(edges, E(fin)->geom); }
 WALK(PK_LOOP_ask_edges, PK_CLASS_loop, loop_edges)
 WALK(PK_LOOP_ask_vertices, PK_CLASS_loop, loop_vertices)
 
