@@ -19,7 +19,6 @@ Public Class Connection
 	Private _odbc As OdbcConnection
 	Private _transaction As OdbcTransaction
 	Private _provider As String = "MSDASQL"
-	Private _errors As String = ""
 
 	''' <summary>ConnectModeEnum; kept for the caller, SQLite opens every file read-write.</summary>
 	Public Property Mode As Integer
@@ -44,14 +43,9 @@ Public Class Connection
 		End Get
 	End Property
 
-	''' <summary>The message of the last failed Open.</summary>
-	Public ReadOnly Property Errors As String
-		Get
-			Return _errors
-		End Get
-	End Property
-
-	Public Sub Open(Optional ConnectionString As String = "", Optional UserID As String = "",
+	''' <summary>Raises when it fails, as ADO does, so State is 1 after it and the library never
+	''' reaches Errors.</summary>
+	Public Sub Open(ConnectionString As String, Optional UserID As String = "",
 	 Optional Password As String = "", Optional Options As Integer = -1)
 		Dim oleDb = ConnectionString.IndexOf("Provider=", StringComparison.OrdinalIgnoreCase) >= 0
 		Dim given As New DbConnectionStringBuilder(Not oleDb) With {.ConnectionString = ConnectionString}
@@ -75,13 +69,11 @@ Public Class Connection
 			connection.Open()
 			_odbc = connection
 			If excel Then ReadWorkbook(file)
-		Catch ex As Exception
-			_errors = ex.Message
+		Catch
 			connection.Dispose()
 			_odbc = Nothing
 			Throw
 		End Try
-		_errors = ""
 	End Sub
 
 	Private Shared Function Value(keys As DbConnectionStringBuilder, ParamArray names() As String) As String
@@ -137,8 +129,7 @@ Public Class Connection
 	End Function
 
 	''' <summary>Rows come back as an open Recordset, other commands give a closed one.</summary>
-	Public Function Execute(CommandText As String, Optional ByRef RecordsAffected As Object = Nothing,
-	 Optional Options As Integer = -1) As Recordset
+	Public Function Execute(CommandText As String, ByRef RecordsAffected As Object, Options As Integer) As Recordset
 		Dim records As New Recordset With {.ActiveConnection = Me}
 		records.Read(CommandText, RecordsAffected)
 		Return records

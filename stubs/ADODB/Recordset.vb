@@ -23,8 +23,7 @@ Public Class Recordset
 	Public Property ActiveConnection As Connection
 
 	Public Sub Open(Source As String, Optional ActiveConnection As Object = Nothing, Optional CursorType As Integer = -1,
-	 Optional LockType As Integer = -1, Optional Options As Integer = -1)
-		If TypeOf ActiveConnection Is Connection Then Me.ActiveConnection = ActiveConnection
+	 Optional LockType As Integer = -1)
 		Read(Source, Nothing)
 	End Sub
 
@@ -150,7 +149,7 @@ Public Class Recordset
 		_position = Math.Max(-1, Math.Min(position, _rows.Count))
 	End Sub
 
-	Public Sub Move(NumRecords As Integer, Optional Start As Object = Nothing)
+	Public Sub Move(NumRecords As Integer)
 		If (NumRecords > 0 AndAlso EOF) OrElse (NumRecords < 0 AndAlso BOF) Then Throw NoCurrentRecord()
 		Go(_position, NumRecords)
 	End Sub
@@ -173,8 +172,7 @@ Public Class Recordset
 
 	''' <summary>Searches from the current row, SkipRecords rows on, forward (1) or backward (-1);
 	''' with no match the position is EOF going forward, BOF going backward.</summary>
-	Public Sub Find(Criteria As String, Optional SkipRecords As Integer = 0, Optional SearchDirection As Integer = 1,
-	 Optional Start As Object = Nothing)
+	Public Sub Find(Criteria As String, SkipRecords As Integer, SearchDirection As Integer)
 		Dim matches As New HashSet(Of DataRow)(_table.Select(Criteria))
 		Dim direction = If(SearchDirection < 0, -1, 1)
 		Dim position = Math.Min(Math.Max(_position, 0), _rows.Count - 1) + direction * SkipRecords
@@ -226,7 +224,7 @@ Public Class Recordset
 		row.AcceptChanges()
 	End Sub
 
-	Public Sub Delete(Optional AffectRecords As Integer = 1)
+	Public Sub Delete(AffectRecords As Integer)
 		Dim row = Current
 		If row.RowState <> DataRowState.Added Then Execute("DELETE FROM " & _source & " WHERE " & Located(), Originals(row).ToArray())
 		row.Delete()
@@ -247,7 +245,7 @@ Public Class Recordset
 
 	''' <summary>Writes the rows the filter shows to a new file: XML with its schema (format 1) or
 	''' the binary serialized table (format 0). An existing file raises, as ADO does.</summary>
-	Public Sub Save(Destination As String, Optional PersistFormat As Integer = 0)
+	Public Sub Save(Destination As String, PersistFormat As Integer)
 		Dim rows = _table.Clone()
 		For Each row In _rows.Where(AddressOf Live)
 			rows.ImportRow(row)
