@@ -128,11 +128,10 @@ Public Class Connection
 		Return cmd
 	End Function
 
-	''' <summary>Rows come back as an open Recordset, other commands give a closed one.</summary>
+	''' <summary>The library only asks whether a Recordset came back: the rows of a query are not read.</summary>
 	Public Function Execute(CommandText As String, ByRef RecordsAffected As Object, Options As Integer) As Recordset
-		Dim records As New Recordset With {.ActiveConnection = Me}
-		records.Read(CommandText, RecordsAffected)
-		Return records
+		RecordsAffected = Command(CommandText).ExecuteNonQuery()
+		Return New Recordset()
 	End Function
 
 	''' <summary>ODBC has no nested transactions: the level is always 1.</summary>

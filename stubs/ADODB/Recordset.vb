@@ -24,12 +24,7 @@ Public Class Recordset
 
 	Public Sub Open(Source As String, Optional ActiveConnection As Object = Nothing, Optional CursorType As Integer = -1,
 	 Optional LockType As Integer = -1)
-		Read(Source, Nothing)
-	End Sub
-
-	Friend Sub Read(sql As String, ByRef recordsAffected As Object)
-		Using reader = ActiveConnection.Command(sql).ExecuteReader()
-			recordsAffected = reader.RecordsAffected
+		Using reader = Me.ActiveConnection.Command(Source).ExecuteReader()
 			If reader.FieldCount = 0 Then Return
 			_schema = reader.GetSchemaTable()
 			_table = New DataTable("Recordset")
@@ -44,7 +39,7 @@ Public Class Recordset
 		End Using
 		_table.AcceptChanges()
 		_rows.Clear()
-		_source = Regex.Match(sql, "\bFROM\s+(\[[^\]]+\]|[^\s;,()]+)", RegexOptions.IgnoreCase).Groups(1).Value
+		_source = Regex.Match(Source, "\bFROM\s+(\[[^\]]+\]|[^\s;,()]+)", RegexOptions.IgnoreCase).Groups(1).Value
 		Filter = 0
 	End Sub
 
