@@ -1,8 +1,3 @@
-Imports System.IO
-Imports System.Runtime.Serialization.Formatters.Binary
-Imports ClosedXML.Excel
-Imports MSOffice.ADODB
-
 ' The ADODB jobs D1-D6 through MSOffice.ADODB, run against the ADO replacement in stubs/ADODB.
 Public Class AdodbTests
 	Implements IDisposable

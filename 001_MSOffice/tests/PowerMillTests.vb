@@ -1,6 +1,3 @@
-Imports VELTELIO.PowerMILL
-Imports EntityType = VELTELIO.PowerMILL.Project.enumEntityType
-
 ' The PowerMILL jobs P1-P8 through the library, against the stand-in in stubs/PowerMILL, which reads
 ' the project files written here (their format is at the top of stubs/PowerMILL/Project.vb).
 Public Class PowerMillTests

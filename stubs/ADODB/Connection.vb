@@ -8,9 +8,6 @@
 ' - a spreadsheet source (the Excel driver, or Extended Properties='Excel ...') is read with
 '   ClosedXML into an in-memory SQLite database, one table [Sheet1$] per sheet, the first row
 '   giving the column names; changes stay in memory.
-Imports System.Data.Common
-Imports System.Runtime.InteropServices
-Imports ClosedXML.Excel
 
 Namespace ADODB
 

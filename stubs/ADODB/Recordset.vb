@@ -4,10 +4,6 @@
 ' the table named after FROM with SQL whose values are parameters; Find and Filter take ADO's
 ' criteria, which are DataTable expressions; Save writes the rows as XML (format 1) or in the
 ' DataTable's binary serialized form (format 0).
-Imports System.IO
-Imports System.Runtime.InteropServices
-Imports System.Runtime.Serialization.Formatters.Binary
-Imports System.Text.RegularExpressions
 
 Namespace ADODB
 
