@@ -1,6 +1,7 @@
 // Usage: NXPK.Example <radius> <length>
 // Makes a cylinder of that radius on the kernel, makes its solid body of that length, and prints
-// each face's surface class (with the cylinder's radius and each plane's height), the body's edge count and each edge's convexity.
+// each face's surface class (with the cylinder's radius and each plane's height), the body's edge
+// count and each edge's convexity.
 using System;
 using System.Globalization;
 using NXPK;
