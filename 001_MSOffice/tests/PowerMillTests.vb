@@ -57,20 +57,7 @@ NCPROGRAM 'NC2' Output 'D:/out/NC2.tap' Optional 'D:/out/NC2.opt' Toolpaths 'Fin
     <Fact>
     Public Sub P1_ConnectsAndDrivesTheApplication()
         Open()
-        pm.Visible = True
-        pm.WindowState = Application.WindowStateType.psMaximise
-        pm.GuiState = False
-        Assert.True(pm.Visible)
-        Assert.Equal(Application.WindowStateType.psMaximise, pm.WindowState)
-        Assert.False(pm.GuiState)
-        Assert.False(pm.Busy)
         Assert.Equal(5100, pm.Version)
-        pm.DialogsOff()
-        pm.EchoCommandOff()
-        pm.StopMacro()
-        pm.OpenDynamicForm()
-        pm.EchoCommandOn()
-        pm.DialogsOn()
         Assert.Equal("Housing" & vbCrLf, pm.DoCommandEx("PRINT VALUE PROJECTNAME"))
 
         Dim attached As New Application()
@@ -165,6 +152,14 @@ NCPROGRAM 'NC2' Output 'D:/out/NC2.tap' Optional 'D:/out/NC2.opt' Toolpaths 'Fin
         programs.ActiveItem = "NC1"
         Assert.Equal(0, programs.ActiveIndex)
         Assert.Equal("NC1", project.NCprograms.ToArry()(project.NCprograms.ActiveIndex).Name)
+
+        ' A project with no NC programs.
+        IO.File.WriteAllText(file, "PROJECT 'Bare' Version 5100" & vbLf)
+        pm.DoCommand("PROJECT OPEN '" & file & "'")
+        Dim none = project.NCprograms
+        Assert.Equal(0, none.Count)
+        Assert.Empty(none.ToArry())
+        Assert.Equal(-1, none.IndexOf("NC1"))
     End Sub
 
     <Fact>

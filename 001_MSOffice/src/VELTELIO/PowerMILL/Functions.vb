@@ -572,6 +572,7 @@ Namespace VELTELIO.PowerMILL
 				reta = Split(CType(ret, String), vbCrLf)
 				i = 0
 				intActive = -1
+				names = New String() {}
 				For m As Integer = 1 To reta.Length - 1
 					startind = InStr(reta(m), "'")
 					endind = InStrRev(reta(m), "'")

@@ -237,10 +237,6 @@ Public Class Tool
   AskObject = _Tool
  End Function
 
- Public Function AskParentObject() As Object
-  AskParentObject = _pmapp
- End Function
-
 End Class
 
 Public Class Workplane
@@ -258,10 +254,6 @@ Public Class Workplane
   AskObject = _Workplane
  End Function
 
- Public Function AskParentObject() As Object
-  AskParentObject = _pmapp
- End Function
-
 End Class
 
 Public Class ToolpathFeedRate
@@ -277,10 +269,6 @@ Public Class ToolpathFeedRate
 
  Public Function AskObject() As Object
   AskObject = _ToolpathFeedRate
- End Function
-
- Public Function AskParentObject() As Object
-  AskParentObject = _pmapp
  End Function
 
 End Class
