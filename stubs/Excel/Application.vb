@@ -8,8 +8,6 @@ Public Class Application
     Private Const RunningKey As String = "RunningObject:Excel.Application"
     Friend ReadOnly Books As New List(Of Workbook)
     Friend ActiveBook As Workbook
-    ' What went to the printer, one text a job.
-    Friend ReadOnly Printed As New List(Of String)
     Private booksMade As Integer
 
     ' Registers itself as running, as Windows' running object table would (stubs/GetObject.vb).

@@ -175,7 +175,8 @@ Public Class Range
     End Function
 
     ' A two-dimensional array (any lower bounds) fills the first block from its corner; any other value
-    ' fills every cell. A text starting with "=" is a formula, as when typed in.
+    ' fills every cell. A text starting with "=" is a formula, as when typed in; written to many cells,
+    ' its relative references move with each cell from the first.
     Private Sub Write(value As Object)
         Dim values = TryCast(value, Array)
         If values IsNot Nothing AndAlso values.Rank = 2 Then
@@ -184,6 +185,10 @@ Public Class Range
                     Put(First.Cell(r + 1, c + 1), values.GetValue(values.GetLowerBound(0) + r, values.GetLowerBound(1) + c))
                 Next
             Next
+        ElseIf TypeOf value Is String AndAlso CStr(value).StartsWith("=") Then
+            Put(First.FirstCell(), value)
+            Dim relative = First.FirstCell().FormulaR1C1
+            Blocks.ForEach(Sub(b) b.FormulaR1C1 = relative)
         Else
             For Each cell In Blocks.SelectMany(Function(b) b.Cells())
                 Put(cell, value)
@@ -336,8 +341,9 @@ Public Class Range
         Return True
     End Function
 
+    ' Contents and formats: after ClosedXML's All, the cell read again keeps its old font.
     Public Function Clear() As Boolean
-        Return ClearOf(XLClearOptions.All)
+        Return ClearOf(XLClearOptions.AllContents Or XLClearOptions.AllFormats)
     End Function
 
     Public Function ClearContents() As Boolean

@@ -28,11 +28,10 @@ Public Class Shapes
         Return All()(CInt(index) - 1)
     End Function
 
-    ' The shapes of one index or of an array of them.
+    ' The shapes of one index or of an array of them, of which the library reads nothing.
     Public ReadOnly Property Range(index As Object) As ShapeRange
         Get
-            Dim indexes = If(TypeOf index Is Array, CType(index, Array).Cast(Of Object)(), {index})
-            Return New ShapeRange(App, indexes.Select(AddressOf Item).ToList())
+            Return New ShapeRange(App)
         End Get
     End Property
 
@@ -89,11 +88,9 @@ End Class
 
 Public Class ShapeRange
     Inherits Part
-    Friend ReadOnly Shapes As List(Of Shape)
 
-    Friend Sub New(app As Application, shapes As List(Of Shape))
+    Friend Sub New(app As Application)
         MyBase.New(app)
-        Me.Shapes = shapes
     End Sub
 End Class
 
@@ -114,17 +111,15 @@ Public Class ShapeNodes
 
     Public ReadOnly Property Item(index As Integer) As ShapeNode
         Get
-            Return New ShapeNode(App, Points(index - 1))
+            Return New ShapeNode(App)
         End Get
     End Property
 End Class
 
 Public Class ShapeNode
     Inherits Part
-    Friend ReadOnly Point As PointF
 
-    Friend Sub New(app As Application, point As PointF)
+    Friend Sub New(app As Application)
         MyBase.New(app)
-        Me.Point = point
     End Sub
 End Class

@@ -233,18 +233,14 @@ Public Class Sheets
     End Sub
 
     ' Each visible sheet prints as one page: its used cells as shown, a line a row, a tab between
-    ' cells. Pages from..to (with no to, to the last) go to the printer, here a list the application
-    ' keeps, or with printToFile to the file named.
+    ' cells. Pages from..to (with no to, to the last) go to the printer, which is not here, or with
+    ' printToFile to the file named.
     Public Sub PrintOut(Optional from As Integer = 1, Optional [to] As Object = Nothing, Optional copies As Integer = 1, Optional preview As Boolean = False, Optional activePrinter As String = "", Optional printToFile As Boolean = False, Optional collate As Boolean = False, Optional prToFileName As String = "")
         Dim first = Math.Max(from, 1)
         Dim pages = All.Where(Function(sheet) sheet.Xl.Visibility = XLWorksheetVisibility.Visible).Skip(first - 1)
         If [to] IsNot Nothing Then pages = pages.Take(CInt([to]) - first + 1)
         Dim text = String.Concat(pages.Select(Function(sheet) sheet.PrintedText()))
-        If printToFile Then
-            IO.File.WriteAllText(prToFileName, text)
-        Else
-            App.Printed.Add(text)
-        End If
+        If printToFile Then IO.File.WriteAllText(prToFileName, text)
     End Sub
 
     ' Print areas are not held here, so there are none to ignore.

@@ -143,11 +143,9 @@ Public Class Worksheet
         Xl.RecalculateAllFormulas()
     End Sub
 
-    ' True once copied: CopyToAfter reads the result.
-    Public Function Copy(Optional before As Worksheet = Nothing, Optional after As Worksheet = Nothing) As Boolean
+    Public Sub Copy(Optional before As Worksheet = Nothing, Optional after As Worksheet = Nothing)
         Place(before, after, True)
-        Return True
-    End Function
+    End Sub
 
     Public Sub Move(Optional before As Worksheet = Nothing, Optional after As Worksheet = Nothing)
         Place(before, after, False)

@@ -204,18 +204,14 @@ Public Class Worksheet
 
     ''' <summary>
     ''' Copies this sheet to just after `after`, which defaults to this sheet. It returns the sheet
-    ''' that then follows `after`, which is the new copy. If the Copy call returns a false result,
-    ''' it returns Nothing instead.
+    ''' that then follows `after`, which is the new copy.
     ''' </summary>
     Public Function CopyToAfter(Optional after As Worksheet = Nothing) As Worksheet
         If after Is Nothing Then after = Me
 
         ' The empty first argument skips Before, so `after.Tag` goes to the After parameter.
-        If Tag.Copy(, after.Tag) Then
-            Return after.[Next]
-        Else
-            Return Nothing
-        End If
+        Tag.Copy(, after.Tag)
+        Return after.[Next]
     End Function
 
     ''' <summary>
