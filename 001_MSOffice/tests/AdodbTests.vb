@@ -111,6 +111,7 @@ Public Class AdodbTests
 		Dim records As New Recordset With {.ActiveConnection = _db}
 		Assert.True(records.OpenByOrder("Parts", "Name"))
 		Assert.True(records.BOF = False AndAlso records.IsOpen)
+		Assert.Equal(1, records.State)
 		Assert.Equal(4, records.RecordCount)
 		Assert.Equal(4, records.ItemCount)
 		Assert.Equal("axle", records(1))
@@ -133,6 +134,7 @@ Public Class AdodbTests
 		Assert.Equal("axle", records("Name"))
 		records.Close()
 		Assert.False(records.IsOpen)
+		Assert.Equal(0, records.State)
 
 		Assert.True(records.OpenSource("Parts WHERE Price > 1"))
 		Assert.Equal("gear,axle", Names(records))

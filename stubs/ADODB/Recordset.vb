@@ -116,17 +116,6 @@ Public Class Recordset
 		End Set
 	End Property
 
-	''' <summary>RecordStatusEnum of the current row: new 1, modified 2, unmodified 8.</summary>
-	Public ReadOnly Property Status As Integer
-		Get
-			Select Case Current.RowState
-				Case DataRowState.Added : Return 1
-				Case DataRowState.Modified : Return 2
-				Case Else : Return 8
-			End Select
-		End Get
-	End Property
-
 	''' <summary>Steps count live rows from position, stopping before the first (BOF) or after
 	''' the last (EOF).</summary>
 	Private Sub Go(position As Integer, count As Integer)

@@ -358,7 +358,7 @@ Public Class Recordset
 
 	Public ReadOnly Property State As Integer
 		Get
-			Return _Recordset.Status
+			Return _Recordset.State
 		End Get
 	End Property
 
