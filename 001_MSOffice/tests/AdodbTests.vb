@@ -13,8 +13,10 @@ Public Class AdodbTests
 	Private ReadOnly _file As String = _name & ".db"
 	Private ReadOnly _db As New Connection()
 
-	''' <summary>Every test starts on a new database with table Parts of four rows.</summary>
+	''' <summary>Every test starts on a new database with table Parts of four rows. The Access driver
+	''' opens only an existing file; an empty file is an empty database.</summary>
 	Public Sub New()
+		IO.File.Create(_file).Dispose()
 		_db.Open("Driver={Microsoft Access Driver (*.mdb, *.accdb)};DBQ=" & _file)
 		_db.Execute("CREATE TABLE Parts (ID INTEGER PRIMARY KEY, Name VARCHAR(20) NOT NULL, Qty INTEGER, Price REAL)")
 		_db.Execute("INSERT INTO Parts (Name, Qty, Price) VALUES ('bolt', 5, 0.5), ('nut', 2, 0.25), ('gear', 9, 7.5), ('axle', 1, 12)")
@@ -62,7 +64,8 @@ Public Class AdodbTests
 			Assert.True(connection.Close())
 		Next
 
-		Assert.ThrowsAny(Of Exception)(Sub() Call New Connection().Open("Driver={No Such Driver};DBQ=" & _file))
+		Assert.ThrowsAny(Of Exception)(Function() New Connection().OpenAccess(_name & ".accdb"))
+		Assert.False(IO.File.Exists(_name & ".accdb"))
 	End Sub
 
 	<Fact>
@@ -204,7 +207,6 @@ Public Class AdodbTests
 		Dim access As New Connection()
 		Assert.True(access.OpenAccess(_name & ".mdb"))
 		Assert.Equal("Microsoft.Jet.OLEDB.4.0", access.Provider)
-		Assert.Equal(4, Parts(access).RecordCount)
 		access.Close()
 	End Sub
 

@@ -4,7 +4,8 @@
 ' the driver names the library writes (point ODBCSYSINI at this folder):
 ' - ODBC strings are passed on, the file named by DBQ= going to the driver as Database=;
 ' - OLE DB strings (Jet 4.0, ACE 12.0; Data Source=file) open the file through the Access driver
-'   name. Access's own file format can't be written here: an Access database is an SQLite file;
+'   name. Access's own file format can't be written here: an Access database is an SQLite file,
+'   which must exist;
 ' - a spreadsheet source (the Excel driver, or Extended Properties='Excel ...') is read with
 '   ClosedXML into an in-memory SQLite database, one table [Sheet1$] per sheet, the first row
 '   giving the column names; changes stay in memory.
@@ -59,6 +60,8 @@ Public Class Connection
 		Dim file = Value(given, "Data Source", "DBQ", "Database")
 		Dim excel = (Value(given, "Driver") & Value(given, "Extended Properties")).Contains("Excel")
 		odbc("Database") = If(excel, ":memory:", file)
+		' An Access file must exist, as with ADO: the driver then refuses to create it.
+		If Value(odbc, "Driver").Contains("Access") Then odbc("NoCreat") = "1"
 		If UserID <> "" Then odbc("UID") = UserID
 		If Password <> "" Then odbc("PWD") = Password
 		Dim connection As New OdbcConnection(odbc.ConnectionString) With {.ConnectionTimeout = ConnectionTimeout}
