@@ -18,8 +18,9 @@ Public Class AdodbTests
 	Public Sub New()
 		IO.File.Create(_file).Dispose()
 		_db.Open("Driver={Microsoft Access Driver (*.mdb, *.accdb)};DBQ=" & _file)
-		_db.Execute("CREATE TABLE Parts (ID INTEGER PRIMARY KEY, Name VARCHAR(20) NOT NULL, Qty INTEGER, Price REAL)")
-		_db.Execute("INSERT INTO Parts (Name, Qty, Price) VALUES ('bolt', 5, 0.5), ('nut', 2, 0.25), ('gear', 9, 7.5), ('axle', 1, 12)")
+		_db.Execute("CREATE TABLE Parts (ID INTEGER PRIMARY KEY, Name VARCHAR(20) NOT NULL, Qty INTEGER, Price REAL, Added DATE)")
+		_db.Execute("INSERT INTO Parts (Name, Qty, Price, Added) VALUES ('bolt', 5, 0.5, '2024-01-05'), ('nut', 2, 0.25, '2024-02-10'), " &
+		 "('gear', 9, 7.5, '2024-03-15'), ('axle', 1, 12, '2024-04-20')")
 	End Sub
 
 	Public Sub Dispose() Implements IDisposable.Dispose
@@ -28,6 +29,13 @@ Public Class AdodbTests
 			IO.File.Delete(file)
 		Next
 	End Sub
+
+	''' <summary>A new connection to the file, to read what was written there.</summary>
+	Private Function Reopened() As Connection
+		Dim connection As New Connection()
+		connection.OpenAccessByOdbc(_file)
+		Return connection
+	End Function
 
 	Private Function Parts(Optional connection As Connection = Nothing) As Recordset
 		Dim records As New Recordset With {.ActiveConnection = If(connection, _db)}
@@ -106,7 +114,7 @@ Public Class AdodbTests
 		_db.BeginTrans()
 		_db.Execute("DELETE FROM Parts WHERE Qty > 10")
 		_db.CommitTrans()
-		Assert.Equal("bolt,gear", Names(Parts()))
+		Assert.Equal("bolt,gear", Names(Parts(Reopened())))
 	End Sub
 
 	<Fact>
@@ -116,7 +124,7 @@ Public Class AdodbTests
 		Assert.True(records.BOF = False AndAlso records.IsOpen)
 		Assert.Equal(1, records.State)
 		Assert.Equal(4, records.RecordCount)
-		Assert.Equal(4, records.ItemCount)
+		Assert.Equal(5, records.ItemCount)
 		Assert.Equal("axle", records(1))
 		Assert.True(records.MoveNext())
 		Assert.Equal(2, records.AbsolutePosition)
@@ -153,19 +161,33 @@ Public Class AdodbTests
 		records("Name") = "pin"
 		records("Qty") = 30
 		Assert.True(records.Update())
+		records("Qty") = 31
+		Assert.True(records.Update())
 		Assert.True(records.MoveFirst())
 		Assert.True(records.Move(1))
 		records("Qty") = 20
+		records("Added") = #6/1/2025#
 		Assert.True(records.Update())
 		Assert.True(records.Move(2))
 		records.Delete()
 		Assert.True(records.MoveNext())
 		Assert.Equal("pin", records("Name"))
+		' Of two identical rows in a table with no key, one goes.
+		_db.Execute("CREATE TABLE Log (Msg TEXT)")
+		_db.Execute("INSERT INTO Log VALUES ('start'), ('start')")
+		Dim log As New Recordset With {.ActiveConnection = _db}
+		Assert.True(log.OpenSource("Log"))
+		log.Delete()
 
-		records = Parts()
+		records = Parts(Reopened())
 		Assert.Equal("bolt,nut,gear,pin", Names(records))
-		Assert.True(records.OpenByWhere("Parts", "Qty >= 20"))
+		Assert.True(records.OpenByWhere("Parts", "Qty IN (20, 31)"))
 		Assert.Equal("nut,pin", Names(records))
+		Assert.True(records.MoveFirst())
+		Assert.Equal(#6/1/2025#, records("Added"))
+		log.ActiveConnection = Reopened()
+		Assert.True(log.OpenSource("Log"))
+		Assert.Equal(1, log.RecordCount)
 	End Sub
 
 	<Fact>

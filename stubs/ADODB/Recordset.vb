@@ -1,7 +1,8 @@
 ' Replacement for ADO's Recordset (ADODB.RecordSet), a Windows COM library that Linux lacks.
 ' It holds the members MSOffice.ADODB.Recordset calls. Open reads the rows of its SQL through
-' the Connection's ODBC connection into memory (a DataTable); AddNew/Update/Delete write back to
-' the table named after FROM with SQL whose values are parameters; Find and Filter take ADO's
+' the Connection's ODBC connection into memory (a DataTable), a table's rows with their rowid;
+' AddNew/Update/Delete write back to the table named after FROM with SQL whose values are
+' parameters, each row located by its rowid; Find and Filter take ADO's
 ' criteria, which are DataTable expressions; Save writes the rows as XML (format 1) or in the
 ' DataTable's binary serialized form (format 0).
 
@@ -13,6 +14,7 @@ Public Class Recordset
 	Private _schema As DataTable
 	Private _source As String
 	Private _rows As New List(Of DataRow)
+	Private ReadOnly _rowids As New Dictionary(Of DataRow, Object)
 	Private _position As Integer
 	Private _filter As Object = 0
 
@@ -20,22 +22,28 @@ Public Class Recordset
 
 	Public Sub Open(Source As String, Optional ActiveConnection As Object = Nothing, Optional CursorType As Integer = -1,
 	 Optional LockType As Integer = -1)
-		Using reader = Me.ActiveConnection.Command(Source).ExecuteReader()
+		_source = Regex.Match(Source, "\bFROM\s+(\[[^\]]+\]|[^\s;,()]+)", RegexOptions.IgnoreCase).Groups(1).Value
+		' From a table each row comes with its rowid, read as the first column and kept aside.
+		Dim keyed = Regex.IsMatch(Source, "^\s*SELECT\s+(?!DISTINCT\b)", RegexOptions.IgnoreCase) AndAlso "table".Equals(
+		 Me.ActiveConnection.Command("SELECT type FROM sqlite_master WHERE name = ? COLLATE NOCASE", _source.Trim("["c, "]"c)).ExecuteScalar())
+		Dim first = If(keyed, 1, 0)
+		Using reader = Me.ActiveConnection.Command(If(keyed, Regex.Replace(Source, "^\s*SELECT\s", "SELECT _rowid_, ", RegexOptions.IgnoreCase), Source)).ExecuteReader()
 			If reader.FieldCount = 0 Then Return
 			_schema = reader.GetSchemaTable()
+			If keyed Then _schema.Rows.RemoveAt(0)
 			_table = New DataTable("Recordset")
-			For i = 0 To reader.FieldCount - 1
+			For i = first To reader.FieldCount - 1
 				_table.Columns.Add(reader.GetName(i), reader.GetFieldType(i))
 			Next
 			Dim values(reader.FieldCount - 1) As Object
+			_rowids.Clear()
 			While reader.Read()
 				reader.GetValues(values)
-				_table.Rows.Add(values)
+				_rowids(_table.Rows.Add(values.Skip(first).ToArray())) = If(keyed, values(0), DBNull.Value)
 			End While
 		End Using
 		_table.AcceptChanges()
 		_rows.Clear()
-		_source = Regex.Match(Source, "\bFROM\s+(\[[^\]]+\]|[^\s;,()]+)", RegexOptions.IgnoreCase).Groups(1).Value
 		Filter = 0
 	End Sub
 
@@ -184,7 +192,8 @@ Public Class Recordset
 	End Sub
 
 	''' <summary>Writes the current row's pending change: INSERT of the fields set on a new row,
-	''' UPDATE of the changed fields on an edited one, located by all of its read values.</summary>
+	''' which is then read back with its rowid, key and defaults; UPDATE of the changed fields on
+	''' an edited one, located by its rowid.</summary>
 	Public Sub Update()
 		Dim row = Current
 		Dim columns = _table.Columns.Cast(Of DataColumn)()
@@ -194,11 +203,19 @@ Public Class Recordset
 			Execute(If(given.Count = 0, "INSERT INTO " & _source & " DEFAULT VALUES",
 			 "INSERT INTO " & _source & " (" & String.Join(", ", given.Select(Function(c) "[" & c.ColumnName & "]")) &
 			 ") VALUES (" & String.Join(", ", given.Select(Function(c) "?")) & ")"), values)
+			Dim read(columns.Count()) As Object
+			Using reader = ActiveConnection.Command("SELECT _rowid_, " & String.Join(", ", columns.Select(Function(c) "[" & c.ColumnName & "]")) &
+			 " FROM " & _source & " WHERE _rowid_ = last_insert_rowid()").ExecuteReader()
+				reader.Read()
+				reader.GetValues(read)
+			End Using
+			row.ItemArray = read.Skip(1).ToArray()
+			_rowids(row) = read(0)
 		ElseIf row.RowState = DataRowState.Modified Then
 			Dim changed = columns.Where(Function(c) Not row(c).Equals(row(c, DataRowVersion.Original))).ToList()
 			If changed.Count > 0 Then
 				Execute("UPDATE " & _source & " SET " & String.Join(", ", changed.Select(Function(c) "[" & c.ColumnName & "] = ?")) &
-				 " WHERE " & Located(), changed.Select(Function(c) row(c)).Concat(Originals(row)).ToArray())
+				 " WHERE _rowid_ = ?", changed.Select(Function(c) row(c)).Concat({_rowids(row)}).ToArray())
 			End If
 		End If
 		row.AcceptChanges()
@@ -206,21 +223,16 @@ Public Class Recordset
 
 	Public Sub Delete(AffectRecords As Integer)
 		Dim row = Current
-		If row.RowState <> DataRowState.Added Then Execute("DELETE FROM " & _source & " WHERE " & Located(), Originals(row).ToArray())
+		If row.RowState <> DataRowState.Added Then Execute("DELETE FROM " & _source & " WHERE _rowid_ = ?", {_rowids(row)})
 		row.Delete()
 		row.AcceptChanges()
 	End Sub
 
-	Private Function Located() As String
-		Return String.Join(" AND ", _table.Columns.Cast(Of DataColumn)().Select(Function(c) "[" & c.ColumnName & "] IS ?"))
-	End Function
-
-	Private Function Originals(row As DataRow) As IEnumerable(Of Object)
-		Return _table.Columns.Cast(Of DataColumn)().Select(Function(c) row(c, DataRowVersion.Original))
-	End Function
-
+	''' <summary>Runs a write; one that changes no row raises, as ADO does.</summary>
 	Private Sub Execute(sql As String, values() As Object)
-		ActiveConnection.Command(sql, values).ExecuteNonQuery()
+		If ActiveConnection.Command(sql, values).ExecuteNonQuery() = 0 Then
+			Throw New COMException("Row cannot be located for updating. Some values may have been changed since it was last read.", &H80040E38)
+		End If
 	End Sub
 
 	''' <summary>Writes the rows the filter shows to a new file: XML with its schema (format 1) or
