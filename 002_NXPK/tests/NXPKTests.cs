@@ -14,15 +14,25 @@ public class NXPKTests
         Cylinder.Create(new CylinderSf { Point = Origin, Normal = Z, ReferenceDirection = X, Radius = radius });
 
     [Fact]
-    public void N1_TwoCylindersReadBackTheirOwnForms()
+    public void N1_EachSurfaceReadsBackItsForm()
     {
-        var first = MakeCylinder(2.5);
-        var second = Cylinder.Create(new CylinderSf { Point = new Point3D(-4, 0, 1), Normal = new Vector3D(0, 1, 0), ReferenceDirection = Z, Radius = 0.75 });
+        var y = new Vector3D(0, 1, 0);
+        var plane = new PlaneSf { Point = Origin, Normal = X, ReferenceDirection = y };
+        var cylinder = new CylinderSf { Point = new Point3D(-4, 0, 1), Normal = y, ReferenceDirection = Z, Radius = 0.75 };
+        var cone = new ConeSf { Point = Origin, Normal = Z, ReferenceDirection = X, Radius = 1.5, SemiAngle = 0.25 };
+        var sphere = new SphereSf { Point = new Point3D(5, 6, 7), Normal = X, ReferenceDirection = Z, Radius = 4 };
+        var torus = new TorusSf { Point = Origin, Normal = y, ReferenceDirection = X, MajorRadius = 5, MinorRadius = 2 };
+        Assert.Equivalent(plane, Plane.Create(plane).Ask());
+        Assert.Equivalent(cylinder, Cylinder.Create(cylinder).Ask());
+        Assert.Equivalent(cone, Cone.Create(cone).Ask());
+        Assert.Equivalent(sphere, Sphere.Create(sphere).Ask());
+        Assert.Equivalent(torus, Torus.Create(torus).Ask());
 
-        CylinderSf a = first.Ask(), b = second.Ask();
-        Assert.Equal((1.0, 2.0, 3.0, 1.0, 2.5), (a.Point.X, a.Point.Y, a.Point.Z, a.Normal.Z, a.Radius));
-        Assert.Equal((-4.0, 1.0, 1.0, 0.75), (b.Point.X, b.Point.Z, b.Normal.Y, b.Radius));
-        Assert.Equal(1.0, b.ReferenceDirection.Z);
+        var ring = MakeCylinder(1).MakeSolidBody(0, 1).FirstEdge.Curve;
+        var swept = Swept.Create(new SweptSf { Curve = ring, Drection = Z }).Ask();
+        var revolve = Revolve.Create(new RevolveSf { Curve = ring, Point = new Point3D(5, 0, 0), Normal = y }).Ask();
+        Assert.Equal((ring, ring), (swept.Curve, revolve.Curve));
+        Assert.Equivalent((Z, new Point3D(5, 0, 0), y), (swept.Drection, revolve.Point, revolve.Normal));
     }
 
     [Fact]

@@ -117,15 +117,4 @@ public class NXPKTopologyTests
         Assert.Equal((2.0, copy), (side.Ask().Radius, side.Part));
         Assert.Equal(copy, copy.FirstEdge.Faces[1].Body);
     }
-
-    [Fact]
-    public void SweptAndRevolveReadBackTheProfileCurve()
-    {
-        var ring = MakeCylinder(1).MakeSolidBody(0, 1).FirstEdge.Curve;
-        Assert.Equal(CLASS_t.circle, ring.Class);
-        var swept = Swept.Create(new SweptSf { Curve = ring, Drection = Z }).Ask();
-        var revolve = Revolve.Create(new RevolveSf { Curve = ring, Point = new Point3D(5, 0, 0), Normal = new Vector3D(0, 1, 0) }).Ask();
-        Assert.Equal((ring, 1.0), (swept.Curve, swept.Drection.Z));
-        Assert.Equal((ring, 5.0, 1.0), (revolve.Curve, revolve.Point.X, revolve.Normal.Y));
-    }
 }
