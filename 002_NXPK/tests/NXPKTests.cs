@@ -71,7 +71,7 @@ public class NXPKTests
         Assert.False(cylinder.IsCurve || cylinder.IsTopol || cylinder.IsPart);
         Assert.True(Entity.IsEntity(cylinder));
         Assert.Empty(cylinder.OwningGroups);
-        Assert.Equal(cylinder.Partition, Point.CreatepPoint(Origin).Partition);
+        Assert.Equal(Assert.IsType<Partition>(cylinder.MakeSolidBody(0, 1).Partition), cylinder.Partition);
 
         var copy = cylinder.Copy();
         Assert.NotEqual(cylinder.Identifier, copy.Identifier);
