@@ -49,7 +49,8 @@ public class NXPKTopologyTests
         Assert.Equal(LoopType.Outer, top.FirstLoop.Type);
         Assert.Equal((LoopType.Winding, (Loop)null), (side.FirstLoop.Type, side.FindOuterLoop()));
 
-        Assert.Equal(Edge.EdgeConvexity.Convex, edge.AskConvexity());
+        var convexity = (edge.AskConvexity(), edge.AskConvexity(89), edge.AskConvexity(91));
+        Assert.Equal((Edge.EdgeConvexity.Convex, Edge.EdgeConvexity.Convex, Edge.EdgeConvexity.SmoothConvex), convexity);
         var type = edge.AskType();
         Assert.Equal((Edge.VertexTypes.Ring, Enclosure.On, Edge.FinTypes.Normal), (type.VertexType, type.Enclosure, type.FinType));
 
