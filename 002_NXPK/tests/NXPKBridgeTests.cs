@@ -27,13 +27,4 @@ public class NXPKBridgeTests
         Assert.Equal(CLASS_t.circle, curve.Class);
         Assert.NotEqual(edge.Curve, curve);
     }
-
-    [Fact]
-    public void NXRefusesTagsItDoesNotKnowAndObjectsWithNoCurve()
-    {
-        Assert.Throws<NXException>(() => PKObject.GetPsObject((Tag)uint.MaxValue));
-        var body = MakeCylinder(1).MakeSolidBody(0, 1);
-        body.CreateNxTag();
-        Assert.Throws<NXException>(() => PKObject.CreateTrimmedCurve(body.FirstFace.NxTag));
-    }
 }

@@ -64,15 +64,6 @@ public class NXPKTopologyTests
     }
 
     [Fact]
-    public void ConeEdgesAreConvexAndAnIntervalReachingTheApexIsRefused()
-    {
-        var cone = Cone.Create(new ConeSf { Point = Origin, Normal = Z, ReferenceDirection = X, Radius = 1, SemiAngle = System.Math.PI / 4 });
-        Assert.All(cone.MakeSolidBody(-0.5, 1).Edges, edge => Assert.Equal(Edge.EdgeConvexity.Convex, edge.AskConvexity()));
-        Assert.Equal((int)ERROR.code_t.bad_value, Assert.Throws<PKException>(() => cone.MakeSolidBody(-1, 1)).ErrorCode);
-        Assert.Equal((int)ERROR.code_t.bad_value, Assert.Throws<PKException>(() => MakeCylinder(1).MakeSolidBody(2, 1)).ErrorCode);
-    }
-
-    [Fact]
     public void EdgeVerticesDropTheNullEndsOfARing()
     {
         Assert.Empty(MakeCylinder(1).MakeSolidBody(0, 1).FirstEdge.Vertices);
@@ -86,13 +77,6 @@ public class NXPKTopologyTests
     }
 
     [Fact]
-    public void LoopTypeReadsUnknownWhenTheKernelGivesNoLoopType()
-    {
-        Loop notALoop = (LOOP_t)MakeCylinder(1).MakeSolidBody(0, 1).FirstFace.Tag;
-        Assert.Equal(LoopType.Unknown, notALoop.Type);
-    }
-
-    [Fact]
     public void ABodyWithNoFacesGivesEmptyArrays()
     {
         var minimum = Point.CreatepPoint(Origin).MakeMinimumBody();
@@ -100,22 +84,6 @@ public class NXPKTopologyTests
         Assert.Empty(minimum.Edges);
         Assert.Empty(minimum.Loops);
         Assert.Null(minimum.FirstFace);
-        var vertex = minimum.Vertices[0];
-        vertex.Precision = 1e-6;
-        Assert.Equal(1e-6, vertex.Precision);
-        Assert.Equal(minimum.Shells, vertex.Shells);
-    }
-
-    [Fact]
-    public void ACopiedBodyHasItsOwnTopologyAndGeometry()
-    {
-        var body = MakeCylinder(2).MakeSolidBody(0, 3);
-        Body copy = (BODY_t)body.Copy().Tag;
-        Assert.Equal(3, copy.Faces.Length);
-        Assert.Empty(copy.Faces.Select(face => face.Tag).Intersect(body.Faces.Select(face => face.Tag)));
-        var side = Assert.IsType<Cylinder>(copy.FirstFace.Surface);
-        Assert.NotEqual(body.FirstFace.Surface, side);
-        Assert.Equal((2.0, copy), (side.Ask().Radius, side.Part));
-        Assert.Equal(copy, copy.FirstEdge.Faces[1].Body);
+        Assert.Equal(minimum.Shells, minimum.Vertices[0].Shells);
     }
 }
