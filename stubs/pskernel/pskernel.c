@@ -30,7 +30,7 @@ enum {
     PK_EDGE_open_c = 3650, PK_EDGE_closed_c = 3651, PK_EDGE_ring_c = 3652,
     PK_EDGE_wireframe_c = 3700, PK_EDGE_laminar_c = 3701, PK_EDGE_normal_c = 3702, PK_EDGE_general_c = 3703,
     PK_enclosure_outside_c = 5702, PK_enclosure_on_c = 5703,
-    PK_LOOP_type_vertex_c = 5410, PK_LOOP_type_outer_c = 5412, PK_LOOP_type_winding_c = 5414
+    PK_LOOP_type_outer_c = 5412, PK_LOOP_type_winding_c = 5414
 };
 
 /* Records laid out as in 002_NXPK/src/PK/PK_sf_types.cs. */
@@ -62,7 +62,7 @@ typedef struct {
     int part;       /* the body of topology, and of geometry attached to it; a body is its own */
     int up;         /* region: body; shell: region; face: shell; loop: face; fin: loop; acorn vertex: shell */
     int geom;       /* face: surface; edge: curve; fin: edge; vertex: point; spun, swept: profile curve */
-    int vertex[2];  /* edge: start and end vertex, none for a ring; loop: its vertex when isolated */
+    int vertex[2];  /* edge: start and end vertex, none for a ring */
     int sense;      /* face: normal along the surface's; fin: along its edge's curve; region: solid */
     double precision, loc[3], axis[3], ref[3], r1, r2, m[16];
 } entity_t;
@@ -501,7 +501,6 @@ static void edge_faces(int edge, list_t *faces) { FOR(fin, PK_CLASS_fin, edge, B
 
 static void loop_vertices(int loop, list_t *vertices)
 {
-    add(vertices, E(loop)->vertex[0]);
     FOR(fin, PK_CLASS_fin, loop, BY_UP) {
         add(vertices, E(E(fin)->geom)->vertex[0]);
         add(vertices, E(E(fin)->geom)->vertex[1]);
@@ -693,12 +692,11 @@ int PK_LOOP_is_isolated(int loop, PK_LOGICAL_t *is_isolated)
     return no_errors;
 }
 
-/* A loop without fins is a vertex loop. On a cylinder or cone face the stand-in's loops ring the
-   axis, so they wind; a plane face of its bodies has one loop, its outer one. */
+/* On a cylinder or cone face the stand-in's loops ring the axis, so they wind; a plane face of its
+   bodies has one loop, its outer one. */
 static int loop_type(int loop)
 {
     int surf_class = E(E(E(loop)->up)->geom)->cls;
-    if (!find_next(0, PK_CLASS_fin, loop, BY_UP)) return PK_LOOP_type_vertex_c;
     return surf_class == PK_CLASS_cyl || surf_class == PK_CLASS_cone ? PK_LOOP_type_winding_c : PK_LOOP_type_outer_c;
 }
 
@@ -842,12 +840,14 @@ int PK_EDGE_ask_convexity(int edge, const PK_EDGE_ask_convexity_o_t *options, in
 PART_OF(PK_VERTEX_ask_body, PK_CLASS_vertex)
 WALK(PK_VERTEX_ask_faces, PK_CLASS_vertex, vertex_faces)
 
-static void vertex_isolated_loops(int vertex, list_t *loops)
+/* Every loop of the stand-in's bodies has fins, so no vertex has an isolated loop. */
+int PK_VERTEX_ask_isolated_loops(int vertex, int *n_loops, int **loops)
 {
-    FOR(loop, PK_CLASS_loop, E(vertex)->part, BY_PART)
-        if (E(loop)->vertex[0] == vertex) add(loops, loop);
+    CHECK(vertex, PK_CLASS_vertex);
+    *n_loops = 0;
+    *loops = NULL;
+    return no_errors;
 }
-WALK(PK_VERTEX_ask_isolated_loops, PK_CLASS_vertex, vertex_isolated_loops)
 
 /* An acorn vertex lies in its shell; other vertices in the shells of their faces. */
 static void vertex_shells(int vertex, list_t *shells)
