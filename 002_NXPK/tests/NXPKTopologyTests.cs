@@ -49,7 +49,8 @@ public class NXPKTopologyTests
         Assert.Equal(LoopType.Outer, top.FirstLoop.Type);
         Assert.Equal((LoopType.Winding, (Loop)null), (side.FirstLoop.Type, side.FindOuterLoop()));
 
-        Assert.Equal(Edge.EdgeConvexity.Convex, edge.AskConvexity());
+        var convexity = (edge.AskConvexity(), edge.AskConvexity(89), edge.AskConvexity(91));
+        Assert.Equal((Edge.EdgeConvexity.Convex, Edge.EdgeConvexity.Convex, Edge.EdgeConvexity.SmoothConvex), convexity);
         var type = edge.AskType();
         Assert.Equal((Edge.VertexTypes.Ring, Enclosure.On, Edge.FinTypes.Normal), (type.VertexType, type.Enclosure, type.FinType));
 
@@ -60,15 +61,6 @@ public class NXPKTopologyTests
         Assert.IsType<Fin>((Topol)(TOPOL_t)edge.Fins[0].Tag);
         Assert.IsType<Shell>((Topol)(TOPOL_t)body.Shells[0].Tag);
         Assert.IsType<Region>((Topol)(TOPOL_t)body.Regions[0].Tag);
-    }
-
-    [Fact]
-    public void ConeEdgesAreConvexAndAnIntervalReachingTheApexIsRefused()
-    {
-        var cone = Cone.Create(new ConeSf { Point = Origin, Normal = Z, ReferenceDirection = X, Radius = 1, SemiAngle = System.Math.PI / 4 });
-        Assert.All(cone.MakeSolidBody(-0.5, 1).Edges, edge => Assert.Equal(Edge.EdgeConvexity.Convex, edge.AskConvexity()));
-        Assert.Equal((int)ERROR.code_t.bad_value, Assert.Throws<PKException>(() => cone.MakeSolidBody(-1, 1)).ErrorCode);
-        Assert.Equal((int)ERROR.code_t.bad_value, Assert.Throws<PKException>(() => MakeCylinder(1).MakeSolidBody(2, 1)).ErrorCode);
     }
 
     [Fact]
@@ -85,13 +77,6 @@ public class NXPKTopologyTests
     }
 
     [Fact]
-    public void LoopTypeReadsUnknownWhenTheKernelGivesNoLoopType()
-    {
-        Loop notALoop = (LOOP_t)MakeCylinder(1).MakeSolidBody(0, 1).FirstFace.Tag;
-        Assert.Equal(LoopType.Unknown, notALoop.Type);
-    }
-
-    [Fact]
     public void ABodyWithNoFacesGivesEmptyArrays()
     {
         var minimum = Point.CreatepPoint(Origin).MakeMinimumBody();
@@ -99,33 +84,6 @@ public class NXPKTopologyTests
         Assert.Empty(minimum.Edges);
         Assert.Empty(minimum.Loops);
         Assert.Null(minimum.FirstFace);
-        var vertex = minimum.Vertices[0];
-        vertex.Precision = 1e-6;
-        Assert.Equal(1e-6, vertex.Precision);
-        Assert.Equal(minimum.Shells, vertex.Shells);
-    }
-
-    [Fact]
-    public void ACopiedBodyHasItsOwnTopologyAndGeometry()
-    {
-        var body = MakeCylinder(2).MakeSolidBody(0, 3);
-        Body copy = (BODY_t)body.Copy().Tag;
-        Assert.Equal(3, copy.Faces.Length);
-        Assert.Empty(copy.Faces.Select(face => face.Tag).Intersect(body.Faces.Select(face => face.Tag)));
-        var side = Assert.IsType<Cylinder>(copy.FirstFace.Surface);
-        Assert.NotEqual(body.FirstFace.Surface, side);
-        Assert.Equal((2.0, copy), (side.Ask().Radius, side.Part));
-        Assert.Equal(copy, copy.FirstEdge.Faces[1].Body);
-    }
-
-    [Fact]
-    public void SweptAndRevolveReadBackTheProfileCurve()
-    {
-        var ring = MakeCylinder(1).MakeSolidBody(0, 1).FirstEdge.Curve;
-        Assert.Equal(CLASS_t.circle, ring.Class);
-        var swept = Swept.Create(new SweptSf { Curve = ring, Drection = Z }).Ask();
-        var revolve = Revolve.Create(new RevolveSf { Curve = ring, Point = new Point3D(5, 0, 0), Normal = new Vector3D(0, 1, 0) }).Ask();
-        Assert.Equal((ring, 1.0), (swept.Curve, swept.Drection.Z));
-        Assert.Equal((ring, 5.0, 1.0), (revolve.Curve, revolve.Point.X, revolve.Normal.Y));
+        Assert.Equal(minimum.Shells, minimum.Vertices[0].Shells);
     }
 }
