@@ -36,7 +36,7 @@ Public Class Shapes
     End Property
 
     Public Function AddCallout(type As Integer, left As Single, top As Single, width As Single, height As Single) As Shape
-        Dim callout As New Shape(App, "Callout " & (Sheet.Callouts.Count + 1), New RectangleF(left, top, width, height))
+        Dim callout As New Shape(App, "Callout " & (Sheet.Callouts.Count + 1))
         Sheet.Callouts.Add(callout)
         Return callout
     End Function
@@ -62,26 +62,23 @@ Public Class Shapes
     End Function
 End Class
 
-' A picture or a callout, with its bounds in points.
+' A picture or a callout.
 Public Class Shape
     Inherits Part
     Friend ReadOnly Name As String
-    Private ReadOnly Bounds As RectangleF
 
     Friend Sub New(app As Application, picture As ClosedXML.Excel.Drawings.IXLPicture)
-        Me.New(app, picture.Name, New RectangleF(picture.Left * 0.75F, picture.Top * 0.75F, picture.Width * 0.75F, picture.Height * 0.75F))
+        Me.New(app, picture.Name)
     End Sub
 
-    Friend Sub New(app As Application, name As String, bounds As RectangleF)
+    Friend Sub New(app As Application, name As String)
         MyBase.New(app)
         Me.Name = name
-        Me.Bounds = bounds
     End Sub
 
-    ' The outline of a picture or a callout's box: its four corners, clockwise from the top left.
     Public ReadOnly Property Nodes As ShapeNodes
         Get
-            Return New ShapeNodes(App, {New PointF(Bounds.Left, Bounds.Top), New PointF(Bounds.Right, Bounds.Top), New PointF(Bounds.Right, Bounds.Bottom), New PointF(Bounds.Left, Bounds.Bottom)})
+            Return New ShapeNodes(App)
         End Get
     End Property
 End Class
@@ -96,16 +93,15 @@ End Class
 
 Public Class ShapeNodes
     Inherits Part
-    Private ReadOnly Points As PointF()
 
-    Friend Sub New(app As Application, points As PointF())
+    Friend Sub New(app As Application)
         MyBase.New(app)
-        Me.Points = points
     End Sub
 
+    ' The outline of a picture or a callout's box: its four corners.
     Public ReadOnly Property Count As Integer
         Get
-            Return Points.Length
+            Return 4
         End Get
     End Property
 

@@ -224,11 +224,9 @@ End Class
 
 Public Class Tool
 
- Private _pmapp As Object
  Private _Tool As Object
 
  Friend Sub New(ByVal _application As Object, ByVal Tool_object As Object)
-  _pmapp = _application
   _Tool = Tool_object
 
  End Sub
@@ -241,11 +239,9 @@ End Class
 
 Public Class Workplane
 
- Private _pmapp As Object
  Private _Workplane As Object
 
  Friend Sub New(ByVal _application As Object, ByVal Workplane_object As Object)
-  _pmapp = _application
   _Workplane = Workplane_object
 
  End Sub
@@ -258,11 +254,9 @@ End Class
 
 Public Class ToolpathFeedRate
 
- Private _pmapp As Object
  Private _ToolpathFeedRate As Object
 
  Friend Sub New(ByVal _application As Object, ByVal ToolpathFeedRate_object As Object)
-  _pmapp = _application
   _ToolpathFeedRate = ToolpathFeedRate_object
 
  End Sub
