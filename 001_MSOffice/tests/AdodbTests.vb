@@ -152,6 +152,11 @@ Public Class AdodbTests
 		Assert.True(records.EOF)
 		Assert.True(records.OpenByWhere("Parts", "Qty BETWEEN 2 AND 5"))
 		Assert.Equal("bolt,nut", Names(records))
+		' A join and a compound SELECT read their rows without a rowid.
+		Assert.True(records.Open("SELECT b.Name AS Name FROM Parts a JOIN Parts b ON b.ID = a.ID + 1 ORDER BY a.ID"))
+		Assert.Equal("nut,gear,axle", Names(records))
+		Assert.True(records.Open("SELECT Name FROM Parts WHERE Qty < 3 UNION SELECT Name FROM Parts WHERE Qty > 8 ORDER BY Name"))
+		Assert.Equal("axle,gear,nut", Names(records))
 	End Sub
 
 	<Fact>
