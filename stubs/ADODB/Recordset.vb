@@ -22,11 +22,12 @@ Public Class Recordset
 
 	Public Sub Open(Source As String, Optional ActiveConnection As Object = Nothing, Optional CursorType As Integer = -1,
 	 Optional LockType As Integer = -1)
-		_source = Regex.Match(Source, "\bFROM\s+(\[[^\]]+\]|[^\s;,()]+)", RegexOptions.IgnoreCase).Groups(1).Value
+		Dim from = Regex.Match(Source, "\bFROM\s+(\[[^\]]+\]|[^\s;,()]+)(\s+(AS\s+)?\w+)?\s*(,)?", RegexOptions.IgnoreCase)
+		_source = from.Groups(1).Value
 		' From one table, with or without an alias, each row comes with its rowid, read as the first
 		' column and kept aside; a join, a second table or a compound SELECT is read without.
-		Dim keyed = Regex.IsMatch(Source, "^\s*SELECT\s+(?!DISTINCT\b)", RegexOptions.IgnoreCase) AndAlso Not Regex.IsMatch(Source,
-		 "\b(JOIN|UNION|INTERSECT|EXCEPT)\b|\bFROM\s+(\[[^\]]+\]|[^\s;,()]+)(\s+(AS\s+)?\w+)?\s*,", RegexOptions.IgnoreCase) AndAlso "table".Equals(
+		Dim keyed = Regex.IsMatch(Source, "^\s*SELECT\s+(?!DISTINCT\b)", RegexOptions.IgnoreCase) AndAlso Not from.Groups(4).Success AndAlso
+		 Not Regex.IsMatch(Source, "\b(JOIN|UNION|INTERSECT|EXCEPT)\b", RegexOptions.IgnoreCase) AndAlso "table".Equals(
 		 Me.ActiveConnection.Command("SELECT type FROM sqlite_master WHERE name = ? COLLATE NOCASE", _source.Trim("["c, "]"c)).ExecuteScalar())
 		Dim first = If(keyed, 1, 0)
 		Using reader = Me.ActiveConnection.Command(If(keyed, Regex.Replace(Source, "^\s*SELECT\s", "SELECT _rowid_, ", RegexOptions.IgnoreCase), Source)).ExecuteReader()
