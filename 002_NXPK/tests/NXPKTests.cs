@@ -57,6 +57,9 @@ public class NXPKTests
         Assert.Equal(ERROR.code_t.no_errors, TRANSF.create(&turnSf, &turn));
         var moved = v.Transform(turn);
         Assert.Equal((10 - v.Y, v.X, v.Z), (moved.X, moved.Y, moved.Z));
+
+        double[] box = new BOX_t(0, 1, 2, 3, 4, 5);
+        Assert.Equal(new double[] { 0, 1, 2, 3, 4, 5 }, box);
     }
 
     [Fact]

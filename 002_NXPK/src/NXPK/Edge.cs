@@ -138,8 +138,7 @@ namespace NXPK
 					List<Vertex> verticesList = new List<Vertex>();
 					PK.VERTEX_t[] vertices = new PK.VERTEX_t[2];
 					fixed (PK.VERTEX_t* verticesPtr = vertices){
-					// The error code from this call is discarded.
-					PK.EDGE.ask_vertices(Tag, verticesPtr);}
+					PKException.TryCreate(PK.EDGE.ask_vertices(Tag, verticesPtr));}
 					if (vertices[0] != PK.VERTEX_t.@null)
 						verticesList.Add(vertices[0]);
 					// A closed edge reports the same vertex at both ends; comparing avoids listing

@@ -109,8 +109,8 @@ namespace NXPK
 			}
 		}
 		/// <summary>
-		/// The kernel error code is ignored here; vertex, wire and error loop types all collapse to
-		/// Unknown.
+		/// Vertex, wire and error loop types all collapse to Unknown; a failed query raises
+		/// PKException.
 		/// </summary>
 		public unsafe LoopType Type
 		{
@@ -119,7 +119,7 @@ namespace NXPK
 				unsafe
 				{
 					PK.LOOP.type_t loopType;
-					PK.LOOP.ask_type(Tag, &loopType);
+					PKException.TryCreate(PK.LOOP.ask_type(Tag, &loopType));
 					// The cast assumes LoopType shares the kernel numbering for the remaining
 					// types.
 					LoopType type = (LoopType)loopType;

@@ -20,10 +20,10 @@ namespace NXPK
         public double Y { get; set; }
         public double Z { get; set; }
         /// <summary>
-        /// Uses a fixed absolute dot-product tolerance of 1e-9 rather than the kernel test, so the
-        /// result depends on vector lengths.
+        /// Uses a dot-product tolerance of 1e-9 on the unit vectors rather than the kernel test, so
+        /// the result does not depend on vector lengths.
         /// </summary>
-        public bool IsPerpendicular(Vector3D vector) => Math.Abs(Dot(vector)) <= 1e-9;
+        public bool IsPerpendicular(Vector3D vector) => Math.Abs(Unitize().Dot(vector.Unitize())) <= 1e-9;
 
         
 

@@ -51,7 +51,7 @@ namespace PK
 
 		public static unsafe implicit operator double[](BOX_t box)
 		{
-			return Math.AskDoubleArray(&box.coord.FixedElementField, 3);
+			return Math.AskDoubleArray(&box.coord.FixedElementField, 6);
 		}
 	}
 }
