@@ -70,6 +70,7 @@ Public Class AdodbTests
 		For Each connection In {byOdbc, access, server}
 			Assert.Equal(4, Parts(connection).RecordCount)
 			Assert.True(connection.Close())
+			connection.Dispose()
 		Next
 
 		Assert.ThrowsAny(Of Exception)(Function() New Connection().OpenAccess(_name & ".accdb"))
@@ -157,6 +158,8 @@ Public Class AdodbTests
 		Assert.Equal("nut,gear,axle", Names(records))
 		Assert.True(records.Open("SELECT Name FROM Parts WHERE Qty < 3 UNION SELECT Name FROM Parts WHERE Qty > 8 ORDER BY Name"))
 		Assert.Equal("axle,gear,nut", Names(records))
+		records.Close()
+		records.Dispose()
 	End Sub
 
 	<Fact>
@@ -190,6 +193,9 @@ Public Class AdodbTests
 		Assert.Equal("nut,pin", Names(records))
 		Assert.True(records.MoveFirst())
 		Assert.Equal(#6/1/2025#, records("Added"))
+		Assert.False(records.ItemIsNothing("Price"))
+		Assert.True(records.MoveNext())
+		Assert.True(records.ItemIsNothing(3))
 		log.ActiveConnection = Reopened()
 		Assert.True(log.OpenSource("Log"))
 		Assert.Equal(1, log.RecordCount)

@@ -50,7 +50,9 @@ Public Class Recordset
 		Filter = 0
 	End Sub
 
+	''' <summary>A closed recordset raises 3704, as ADO does.</summary>
 	Public Sub Close()
+		If _table Is Nothing Then Throw New COMException("Operation is not allowed when the object is closed.", &H800A0E78)
 		_table = Nothing
 	End Sub
 

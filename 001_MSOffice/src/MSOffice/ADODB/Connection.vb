@@ -86,11 +86,11 @@ Public Class Connection
 		' The extension comparison is case-sensitive, so ".MDB" and every other extension go to
 		' the ACE 12.0 provider.
 		If Path.GetExtension(filename) = ".mdb" Then
-			_Connection.Open("Provider=Microsoft.Jet.OLEDB.4.0;Password=" & password & ";" & _
+			_Connection.Open("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password=" & password & ";" & _
 			 "Data Source=" & filename & ";" & _
 			 "Persist Security Info=false")
 		Else
-			_Connection.Open("Provider=Microsoft.ACE.OLEDB.12.0;Password=" & password & ";" & _
+			_Connection.Open("Provider=Microsoft.ACE.OLEDB.12.0;Jet OLEDB:Database Password=" & password & ";" & _
 								 "Data Source=" & filename & ";" & _
 								 "Persist Security Info=false")
 		End If
@@ -339,7 +339,7 @@ Public Class Connection
 	''' _Connection is Nothing afterwards, so any further call on this instance throws.
 	''' </summary>
 	Public Sub Dispose()
-		_Connection.Close()
+		If _Connection.State <> 0 Then _Connection.Close()
 		_Connection = Nothing
 	End Sub
 

@@ -306,13 +306,13 @@ Public Class Recordset
 
 	Public ReadOnly Property ItemIsNothing(ByVal ID As Integer) As Boolean
 		Get
-			Return _Recordset.Fields.Item(ID) Is Nothing
+			Return IsDBNull(_Recordset.Fields.Item(ID).Value)
 		End Get
 	End Property
 
 	Public ReadOnly Property ItemIsNothing(ByVal filedName As String) As Boolean
 		Get
-			Return _Recordset.Fields.Item(filedName) Is Nothing
+			Return IsDBNull(_Recordset.Fields.Item(filedName).Value)
 		End Get
 	End Property
 
@@ -391,7 +391,7 @@ Public Class Recordset
 
 	Public Sub Dispose()
 		' After this call every member fails, because they all dereference _Recordset.
-		_Recordset.Close()
+		If _Recordset.State <> 0 Then _Recordset.Close()
 		_Recordset = Nothing
 	End Sub
 
