@@ -69,6 +69,10 @@ Namespace MSOffice.Excel
             Assert.Equal("book.xlsx", saved.Name)
             Assert.Equal("Ann", saved.Author)
             Assert.Equal(16.0, saved.Worksheets(1).Range("A3").Value)
+            saved.Name = "renamed.xlsx"
+            saved.FullName = PathOf("moved.xlsx")
+            Assert.True(IO.File.Exists(PathOf("renamed.xlsx")))
+            Assert.Equal(PathOf("moved.xlsx"), saved.FullName)
             Dim copy = app.Workbooks.Open(PathOf("copy.xlsx"), [readOnly]:=True)
             Assert.True(copy.ReadOnly)
             Assert.Equal(7.0, copy.Worksheets(1).Range("A3").Value)

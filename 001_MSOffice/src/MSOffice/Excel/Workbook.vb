@@ -39,12 +39,15 @@ Namespace MSOffice.Excel
             End Set
         End Property
 
+        ''' <summary>
+        ''' Excel's name is read-only: setting FullName or Name saves the workbook under the new name.
+        ''' </summary>
         Public Property FullName As String
             Get
                 Return Tag.FullName
             End Get
             Set(value As String)
-                Tag.FullName = value
+                SaveAs(value)
             End Set
         End Property
 
@@ -53,7 +56,7 @@ Namespace MSOffice.Excel
                 Return Tag.Name
             End Get
             Set(value As String)
-                Tag.Name = value
+                SaveAs(System.IO.Path.Combine(Path, value))
             End Set
         End Property
 
