@@ -215,6 +215,18 @@ NCPROGRAM 'NC2' Output 'D:/out/NC2.tap' Optional 'D:/out/NC2.opt' Toolpaths 'Fin
         Dim workplane = project.Workplanes.CreateWorkplane()
         Assert.Equal("1", workplane.AskObject().Name)
         Assert.Equal(3, project.Workplanes.Count)
+
+        ' Under a culture that writes a decimal comma, coordinates still go with a point.
+        Dim culture = Globalization.CultureInfo.CurrentCulture
+        Globalization.CultureInfo.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Dim fine = patterns.CreatePattern()
+        fine.InsertSketch()
+        fine.AddPoint(0.5, 1.25)
+        fine.AddPoint(2.5, 0.75, 0.5)
+        fine.AddPoint(New Double() {1.5, 2.25, 0})
+        fine.QuitSketch()
+        Globalization.CultureInfo.CurrentCulture = culture
+        Assert.Equal(New Double() {0.5, 2.5, 0.75, 2.25, 0, 0.5}, Size(project, EntityType.pmPattern, fine.Name))
     End Sub
 
     <Fact>

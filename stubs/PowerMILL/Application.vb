@@ -2,7 +2,7 @@
 ' here). It holds one project (Project.vb) and answers the macro commands the library sends through
 ' DoCommand and DoCommandEx from what that project holds. Commands that only steer the screen are
 ' accepted plainly; an unknown command or entity raises, as PowerMILL reports an error. Numbers are
-' printed with a point; X, Y and Z values are read as the caller wrote them.
+' printed and read with a point, whatever the culture.
 <Runtime.InteropServices.ProgId("PowerMill.Application")>
 Public Class Application
     Private Const Running As String = "RunningObject:PowerMill.Application"
@@ -185,7 +185,7 @@ Public Class Application
                 _relative = key = "RELATIVE"
                 _coordinates = If(_relative, New Double(2) {}, LastPoint())
             Case "X", "Y", "Z"
-                _coordinates(Asc(key) - Asc("X")) = CDbl(args(0))
+                _coordinates(Asc(key) - Asc("X")) = Double.Parse(args(0), CultureInfo.InvariantCulture)
             Case "ADD"
                 Dim point = If(_relative, LastPoint().Select(Function(v, i) v + _coordinates(i)).ToArray(), CType(_coordinates.Clone(), Double()))
                 If Not _open Then strokes.Add(New List(Of Double()))

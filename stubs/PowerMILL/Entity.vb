@@ -46,15 +46,6 @@ Public Class Entity
         Return {points.Min(Function(p) p(0)), points.Min(Function(p) p(1)), points.Min(Function(p) p(2)),
                 points.Max(Function(p) p(0)), points.Max(Function(p) p(1)), points.Max(Function(p) p(2))}
     End Function
-
-    ' The library compares entities with = (Tools.IndexOf, Toolpaths.IndexOf): equal when the same.
-    Public Shared Operator =(ByVal a As Entity, ByVal b As Entity) As Boolean
-        Return a Is b
-    End Operator
-
-    Public Shared Operator <>(ByVal a As Entity, ByVal b As Entity) As Boolean
-        Return a IsNot b
-    End Operator
 End Class
 
 ' A toolpath and the settings the library reads from it.

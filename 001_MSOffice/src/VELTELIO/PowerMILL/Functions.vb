@@ -421,8 +421,7 @@ Namespace VELTELIO.PowerMILL
 			k = Split.Length - 1
 			j = 0
 			For i = 0 To k
-				If IsNumeric(Split(i)) Then
-					Result(j) = Convert.ToDouble(Split(i))
+				If Double.TryParse(Split(i), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, Result(j)) Then
 					j = j + 1
 				End If
 			Next
@@ -560,7 +559,7 @@ Namespace VELTELIO.PowerMILL
 
 		''' <summary>
 		''' Lines are split on CRLF and reading starts at index 1, so the first line is never taken
-		''' as a name. Any exception is shown in a message box and not rethrown.
+		''' as a name. Any exception is raised to the caller.
 		''' </summary>
 		Public Sub Refresh()
 			Try
@@ -588,7 +587,7 @@ Namespace VELTELIO.PowerMILL
 					End If
 				Next
 			Catch ex As Exception
-				MsgBox(ex.ToString)
+				Throw
 			End Try
 
 		End Sub

@@ -24,8 +24,8 @@ Namespace VELTELIO.PowerMILL
         End Property
 
         ''' <summary>
-        ''' Always returns six values. They stay zero when the reply has fewer than six numbers, or
-        ''' when any step throws, since the exception is swallowed.
+        ''' Always returns six values. They stay zero when the reply has fewer than six numbers; a
+        ''' failed step raises.
         ''' </summary>
         Public Function AskModelSize() As Double()
             Dim size(5) As Double
@@ -36,20 +36,20 @@ Namespace VELTELIO.PowerMILL
                 ' Matches signed integers and decimals, for example "-12", "3.5" and "-.25".
                 Dim rx As New Regex("-?\d+\.?\d*|-?\.\d+")
                 Dim value As MatchCollection = rx.Matches(message)
-                ' Only the first six numbers are used, in the order they appear in the reply. Each
-                ' match string is converted implicitly to Double.
+                ' Only the first six numbers are used, in the order they appear in the reply. Val
+                ' reads each match with a point as the decimal sign, whatever the culture.
                 If value.Count >= 6 Then
-                    size(0) = value.Item(0).Value
-                    size(1) = value.Item(1).Value
-                    size(2) = value.Item(2).Value
-                    size(3) = value.Item(3).Value
-                    size(4) = value.Item(4).Value
-                    size(5) = value.Item(5).Value
+                    size(0) = Val(value.Item(0).Value)
+                    size(1) = Val(value.Item(1).Value)
+                    size(2) = Val(value.Item(2).Value)
+                    size(3) = Val(value.Item(3).Value)
+                    size(4) = Val(value.Item(4).Value)
+                    size(5) = Val(value.Item(5).Value)
                 Else
                     MsgBox("取模型尺寸错误")
                 End If
             Catch e As Exception
-
+                Throw
             End Try
         End Function
 

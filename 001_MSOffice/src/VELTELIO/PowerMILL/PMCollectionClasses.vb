@@ -68,8 +68,8 @@ Public Class Model
     End Property
 
     Function AskSize() As Double()
-        ' Six slots; they stay 0 when the command fails or its output holds fewer than six
-        ' numbers, and a failure part way keeps what was filled.
+        ' Six slots; they stay 0 when the command's output holds fewer than six numbers, and a
+        ' failed command or conversion raises.
         Dim size(5) As Double
         Try
             Dim result As Object = Nothing
@@ -84,16 +84,16 @@ Public Class Model
             Dim re As Regex = New Regex("-?\d+\.?\d*|-?\.\d+")
             Dim mc As MatchCollection = re.Matches(result) 'find all
             If mc.Count >= 6 Then
-                ' Each match string is converted to Double implicitly, so parsing follows the
-                ' current culture.
-                size(0) = mc(0).Value
-                size(1) = mc(1).Value
-                size(2) = mc(2).Value
-                size(3) = mc(3).Value
-                size(4) = mc(4).Value
-                size(5) = mc(5).Value
+                ' Val reads each match with a point as the decimal sign, whatever the culture.
+                size(0) = Val(mc(0).Value)
+                size(1) = Val(mc(1).Value)
+                size(2) = Val(mc(2).Value)
+                size(3) = Val(mc(3).Value)
+                size(4) = Val(mc(4).Value)
+                size(5) = Val(mc(5).Value)
             End If
         Catch ex As Exception
+            Throw
         End Try
         Return size
     End Function

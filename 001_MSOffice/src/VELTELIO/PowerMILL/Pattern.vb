@@ -109,9 +109,9 @@ Public Class Pattern
     Public Sub AddPoint(ByVal pt_coord As Double())
         ' X, Y and Z are each sent as their own command, and only then ADD. If ADD came earlier,
         ' the point would be added before all three coordinates were set.
-        _pmapp.DoCommand("X '" & pt_coord(0) & "'")
-        _pmapp.DoCommand("Y '" & pt_coord(1) & "'")
-        _pmapp.DoCommand("Z '" & pt_coord(2) & "'")
+        _pmapp.DoCommand("X '" & pt_coord(0).ToString(Globalization.CultureInfo.InvariantCulture) & "'")
+        _pmapp.DoCommand("Y '" & pt_coord(1).ToString(Globalization.CultureInfo.InvariantCulture) & "'")
+        _pmapp.DoCommand("Z '" & pt_coord(2).ToString(Globalization.CultureInfo.InvariantCulture) & "'")
         _pmapp.DoCommand("ADD")
     End Sub
 
@@ -119,9 +119,9 @@ Public Class Pattern
     ''' Same four commands as the array form, in the same order.
     ''' </summary>
     Public Sub AddPoint(ByVal x As Double, ByVal y As Double, ByVal z As Double)
-        _pmapp.DoCommand("X '" & x & "'")
-        _pmapp.DoCommand("Y '" & y & "'")
-        _pmapp.DoCommand("Z '" & z & "'")
+        _pmapp.DoCommand("X '" & x.ToString(Globalization.CultureInfo.InvariantCulture) & "'")
+        _pmapp.DoCommand("Y '" & y.ToString(Globalization.CultureInfo.InvariantCulture) & "'")
+        _pmapp.DoCommand("Z '" & z.ToString(Globalization.CultureInfo.InvariantCulture) & "'")
         _pmapp.DoCommand("ADD")
     End Sub
 
@@ -130,8 +130,8 @@ Public Class Pattern
     ''' coordinates.
     ''' </summary>
     Public Sub AddPoint(ByVal x As Double, ByVal y As Double)
-        _pmapp.DoCommand("X '" & x & "'")
-        _pmapp.DoCommand("Y '" & y & "'")
+        _pmapp.DoCommand("X '" & x.ToString(Globalization.CultureInfo.InvariantCulture) & "'")
+        _pmapp.DoCommand("Y '" & y.ToString(Globalization.CultureInfo.InvariantCulture) & "'")
         _pmapp.DoCommand("Z '0.0'")
         _pmapp.DoCommand("ADD")
     End Sub

@@ -99,7 +99,7 @@ Public Class NCprogram
   Dim strs() As String
   _pmapp.DoCommandEx("EDIT NCPROGRAM '" & _name & "' PRINT", output)
   strs = Split(output, vbCrLf)
-  ReDim nctoolpath(strs.Length - 11)
+  ReDim nctoolpath(Math.Max(strs.Length - 11, -1))
   If strs.Length > 9 Then
    ' Takes the text after the first space and turns forward slashes into backslashes.
    _outputfile = Replace(Trim(Mid(strs(2), InStr(strs(2), " "))), "/", "\")
@@ -162,28 +162,28 @@ Public Class ToolpathStats
  Public ReadOnly Lifts As Double = 0
 
  Friend Sub New(ByVal app As Object)
-  ' ReadOnly fields may only be set here. If any command or conversion throws, the values read so
-  ' far stay and the remaining fields keep 0.
+  ' ReadOnly fields may only be set here. If any command or conversion throws, the form is
+  ' cancelled and the error raised.
   Try
    Dim output As Object = Nothing
    app.DoCommandEx("PRINT FORMVALUE ToolpathStats.RapidLength", output)
-   RapidLength = Convert.ToDouble(output)
+   RapidLength = Convert.ToDouble(output, Globalization.CultureInfo.InvariantCulture)
    app.DoCommandEx("PRINT FORMVALUE ToolpathStats.PlungeLength", output)
-   PlungeLength = Convert.ToDouble(output)
+   PlungeLength = Convert.ToDouble(output, Globalization.CultureInfo.InvariantCulture)
    app.DoCommandEx("PRINT FORMVALUE ToolpathStats.RampLength", output)
-   RampLength = Convert.ToDouble(output)
+   RampLength = Convert.ToDouble(output, Globalization.CultureInfo.InvariantCulture)
    app.DoCommandEx("PRINT FORMVALUE ToolpathStats.OthersLength", output)
-   OthersLength = Convert.ToDouble(output)
+   OthersLength = Convert.ToDouble(output, Globalization.CultureInfo.InvariantCulture)
    app.DoCommandEx("PRINT FORMVALUE ToolpathStats.LdLnkTotalLength", output)
-   LdLnkTotalLength = Convert.ToDouble(output)
+   LdLnkTotalLength = Convert.ToDouble(output, Globalization.CultureInfo.InvariantCulture)
    app.DoCommandEx("PRINT FORMVALUE ToolpathStats.LinCutLength", output)
-   LinCutLength = Convert.ToDouble(output)
+   LinCutLength = Convert.ToDouble(output, Globalization.CultureInfo.InvariantCulture)
    app.DoCommandEx("PRINT FORMVALUE ToolpathStats.ArcCutLength", output)
-   ArcCutLength = Convert.ToDouble(output)
+   ArcCutLength = Convert.ToDouble(output, Globalization.CultureInfo.InvariantCulture)
    app.DoCommandEx("PRINT FORMVALUE ToolpathStats.TotalCutLength", output)
-   TotalCutLength = Convert.ToDouble(output)
+   TotalCutLength = Convert.ToDouble(output, Globalization.CultureInfo.InvariantCulture)
    app.DoCommandEx("PRINT FORMVALUE ToolpathStats.Length", output)
-   Length = Convert.ToDouble(output)
+   Length = Convert.ToDouble(output, Globalization.CultureInfo.InvariantCulture)
    app.DoCommandEx("PRINT FORMVALUE ToolpathStats.RapidTime", output)
    RapidTime = Asktime(output)
    app.DoCommandEx("PRINT FORMVALUE ToolpathStats.PlungeTime", output)
@@ -203,9 +203,11 @@ Public Class ToolpathStats
    app.DoCommandEx("PRINT FORMVALUE ToolpathStats.Time", output)
    Time = Asktime(output)
    app.DoCommandEx("PRINT FORMVALUE ToolpathStats.Lifts", output)
-   Lifts = Convert.ToDouble(output)
+   Lifts = Convert.ToDouble(output, Globalization.CultureInfo.InvariantCulture)
    app.DoCommand("TOOLPATHSTATS CANCEL")
   Catch ex As Exception
+   app.DoCommand("TOOLPATHSTATS CANCEL")
+   Throw
   End Try
  End Sub
 
@@ -217,7 +219,7 @@ Public Class ToolpathStats
   Asktime = 0.0
   Dim strs() As String
   strs = Split(str, ":")
-  If strs.Length = 3 Then Asktime = 60.0 * CDbl(strs(0)) + CDbl(strs(1)) + CDbl(strs(2)) / 60.0
+  If strs.Length = 3 Then Asktime = 60.0 * Convert.ToDouble(strs(0), Globalization.CultureInfo.InvariantCulture) + Convert.ToDouble(strs(1), Globalization.CultureInfo.InvariantCulture) + Convert.ToDouble(strs(2), Globalization.CultureInfo.InvariantCulture) / 60.0
  End Function
 
 End Class

@@ -296,12 +296,12 @@ Public Class Toolpath
         ' Only the first six numbers are used, in the order they appear. Any extra numbers are
         ' ignored.
         If (checkstrValueMatch.Count >= 6) Then
-            pathSizes(0) = CDbl(checkstrValueMatch(0).Value)
-            pathSizes(1) = CDbl(checkstrValueMatch(1).Value)
-            pathSizes(2) = CDbl(checkstrValueMatch(2).Value)
-            pathSizes(3) = CDbl(checkstrValueMatch(3).Value)
-            pathSizes(4) = CDbl(checkstrValueMatch(4).Value)
-            pathSizes(5) = CDbl(checkstrValueMatch(5).Value)
+            pathSizes(0) = Val(checkstrValueMatch(0).Value)
+            pathSizes(1) = Val(checkstrValueMatch(1).Value)
+            pathSizes(2) = Val(checkstrValueMatch(2).Value)
+            pathSizes(3) = Val(checkstrValueMatch(3).Value)
+            pathSizes(4) = Val(checkstrValueMatch(4).Value)
+            pathSizes(5) = Val(checkstrValueMatch(5).Value)
         Else
             ' With fewer than six numbers, a message naming the toolpath is shown and all six
             ' entries stay 0.

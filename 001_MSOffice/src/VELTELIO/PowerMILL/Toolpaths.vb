@@ -65,7 +65,7 @@ Namespace VELTELIO.PowerMILL
         Public Function IndexOf(ByVal _path As Toolpath) As Integer
             IndexOf = -1
             For i As Integer = 0 To _toolpaths.Count - 1
-                If (_toolpaths.Item(i) = _path.AskObject) Then
+                If (_toolpaths.Item(i) Is _path.AskObject) Then
                     IndexOf = i
                 End If
             Next

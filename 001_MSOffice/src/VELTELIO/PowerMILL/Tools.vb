@@ -41,7 +41,7 @@ Namespace VELTELIO.PowerMILL
         Public Function IndexOf(ByVal _tool As Tool) As Integer
             IndexOf = -1
             For i As Integer = 0 To _tools.Count - 1
-                If (_tools.Item(i) = _tool.AskObject) Then
+                If (_tools.Item(i) Is _tool.AskObject) Then
                     IndexOf = i
                 End If
             Next
