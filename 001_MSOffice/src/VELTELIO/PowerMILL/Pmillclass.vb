@@ -219,7 +219,8 @@ Public Class ToolpathStats
   Asktime = 0.0
   Dim strs() As String
   strs = Split(str, ":")
-  If strs.Length = 3 Then Asktime = 60.0 * Convert.ToDouble(strs(0), Globalization.CultureInfo.InvariantCulture) + Convert.ToDouble(strs(1), Globalization.CultureInfo.InvariantCulture) + Convert.ToDouble(strs(2), Globalization.CultureInfo.InvariantCulture) / 60.0
+  If strs.Length = 3 Then Asktime = 60.0 * Convert.ToDouble(strs(0), Globalization.CultureInfo.InvariantCulture) +
+   Convert.ToDouble(strs(1), Globalization.CultureInfo.InvariantCulture) + Convert.ToDouble(strs(2), Globalization.CultureInfo.InvariantCulture) / 60.0
  End Function
 
 End Class
