@@ -1,4 +1,4 @@
-' The ADODB jobs D1-D6 through MSOffice.ADODB, run against the ADO replacement in stubs/ADODB.
+' The ADODB wrappers (MSOffice.ADODB), run against the ADO replacement in stubs/ADODB.
 Public Class AdodbTests
 	Implements IDisposable
 
@@ -53,7 +53,7 @@ Public Class AdodbTests
 	End Function
 
 	<Fact>
-	Public Sub D1_OpenAndCloseConnections()
+	Public Sub OpenAndCloseConnections()
 		Assert.True(_db.IsConected)
 		Assert.Equal("", _db.Errors)
 		Assert.True(_db.Close())
@@ -78,7 +78,7 @@ Public Class AdodbTests
 	End Sub
 
 	<Fact>
-	Public Sub D1_OpenExcelReadsEachSheetAsTable()
+	Public Sub OpenExcelReadsEachSheetAsTable()
 		Dim book = _name & ".xlsx"
 		Using workbook As New XLWorkbook()
 			Dim sheet = workbook.AddWorksheet("Stock")
@@ -103,7 +103,7 @@ Public Class AdodbTests
 	End Sub
 
 	<Fact>
-	Public Sub D2_ExecuteAndTransactions()
+	Public Sub ExecuteAndTransactions()
 		Dim affected As Object = Nothing
 		Assert.True(_db.Execute("UPDATE Parts SET Qty = Qty + 10 WHERE Qty < 5", affected))
 		Assert.Equal(2, affected)
@@ -119,7 +119,7 @@ Public Class AdodbTests
 	End Sub
 
 	<Fact>
-	Public Sub D3_ReadTableThroughRecordset()
+	Public Sub ReadTableThroughRecordset()
 		Dim records As New Recordset With {.ActiveConnection = _db}
 		Assert.True(records.OpenByOrder("Parts", "Name"))
 		Assert.True(records.BOF = False AndAlso records.IsOpen)
@@ -163,7 +163,7 @@ Public Class AdodbTests
 	End Sub
 
 	<Fact>
-	Public Sub D4_EditRows()
+	Public Sub EditRows()
 		Dim records = Parts()
 		records.AddNew()
 		records("Name") = "pin"
@@ -202,7 +202,7 @@ Public Class AdodbTests
 	End Sub
 
 	<Fact>
-	Public Sub D5_FindAndFilter()
+	Public Sub FindAndFilter()
 		Dim records = Parts()
 		Assert.True(records.Find("Price > 1"))
 		Assert.Equal("gear", records("Name"))
@@ -218,7 +218,7 @@ Public Class AdodbTests
 	End Sub
 
 	<Fact>
-	Public Sub D6_SaveRecordset()
+	Public Sub SaveRecordset()
 		Dim records = Parts()
 		records.Filter = "Qty >= 5"
 		records.SaveAsXML(_name & ".xml")
@@ -235,7 +235,7 @@ Public Class AdodbTests
 
 	<Fact>
 	Public Sub OpenAccess_JetForMdbAceForOthers()
-		' ACE for any other extension: D1 opens the .db file so.
+		' ACE for any other extension: OpenAndCloseConnections opens the .db file so.
 		IO.File.Copy(_file, _name & ".mdb")
 		Dim access As New Connection()
 		Assert.True(access.OpenAccess(_name & ".mdb"))

@@ -1,6 +1,6 @@
 Namespace MSOffice.Excel
 
-    ' Jobs X1-X7 through the library, against the Excel stand-in (stubs/Excel). Each test quits the
+    ' The Excel wrappers, run against the Excel stand-in (stubs/Excel). Each test quits the
     ' instance it started, so none stays registered as running.
     Public Class ExcelTests
         Implements IDisposable
@@ -33,7 +33,7 @@ Namespace MSOffice.Excel
         End Function
 
         <Fact>
-        Public Sub X1_StartsAttachesAndSetsTheApplication()
+        Public Sub StartsAttachesAndSetsTheApplication()
             app.Visible = True
             app.DisplayAlerts = False
             app.SheetsInNewWorkbook = 2
@@ -48,7 +48,7 @@ Namespace MSOffice.Excel
         End Sub
 
         <Fact>
-        Public Sub X2_SavesOpensAndProtectsWorkbooks()
+        Public Sub SavesOpensAndProtectsWorkbooks()
             Dim book = BookWith("data")
             Dim sheet = book.Worksheets(1)
             sheet.Range("A1").Value = 2
@@ -80,7 +80,7 @@ Namespace MSOffice.Excel
         End Sub
 
         <Fact>
-        Public Sub X3_AddsCopiesMovesAndDeletesWorksheets()
+        Public Sub AddsCopiesMovesAndDeletesWorksheets()
             Dim book = BookWith("Data")
             Dim sheets = book.Worksheets
             Dim first = sheets(1)
@@ -107,7 +107,7 @@ Namespace MSOffice.Excel
         End Sub
 
         <Fact>
-        Public Sub X4_ReadsAndWritesCells()
+        Public Sub ReadsAndWritesCells()
             Dim sheet = BookWith("Cells").Worksheets(1)
             Dim block = sheet.Range("A1:B2")
             block.Value = New Object(,) {{1, 2}, {3, 4}}
@@ -139,7 +139,7 @@ Namespace MSOffice.Excel
         End Sub
 
         <Fact>
-        Public Sub X5_FormatsAndEditsCells()
+        Public Sub FormatsAndEditsCells()
             Dim book = BookWith("Hello world")
             Dim sheet = book.Worksheets(1)
             Dim cell = sheet.Range("A1")
@@ -188,7 +188,7 @@ Namespace MSOffice.Excel
         End Sub
 
         <Fact>
-        Public Sub X6_AddsPicturesAndCallouts()
+        Public Sub AddsPicturesAndCallouts()
             Using bitmap As New Drawing.Bitmap(40, 20)
                 bitmap.Save(PathOf("dot.png"), Drawing.Imaging.ImageFormat.Png)
             End Using
@@ -200,7 +200,7 @@ Namespace MSOffice.Excel
         End Sub
 
         <Fact>
-        Public Sub X7_PrintsToFile()
+        Public Sub PrintsToFile()
             Dim book = BookWith("one", "two", "three")
             book.Worksheets(2).Range("B1").Formula = "=1+1"
             book.Worksheets.PrintOut(2, 2, printToFile:=True, prToFileName:=PathOf("printed.txt"))

@@ -1,4 +1,4 @@
-' The PowerMILL jobs P1-P8 through the library, against the stand-in in stubs/PowerMILL, which reads
+' The PowerMILL wrappers, run against the stand-in in stubs/PowerMILL, which reads
 ' the project files written here (their format is at the top of stubs/PowerMILL/Project.vb).
 Public Class PowerMillTests
     Implements IDisposable
@@ -55,7 +55,7 @@ NCPROGRAM 'NC2' Output 'D:/out/NC2.tap' Optional 'D:/out/NC2.opt' Toolpaths 'Fin
     End Function
 
     <Fact>
-    Public Sub P1_ConnectsAndDrivesTheApplication()
+    Public Sub ConnectsAndDrivesTheApplication()
         Open()
         Assert.Equal(5100, pm.Version)
         Assert.Equal("Housing" & vbCrLf, pm.DoCommandEx("PRINT VALUE PROJECTNAME"))
@@ -68,7 +68,7 @@ NCPROGRAM 'NC2' Output 'D:/out/NC2.tap' Optional 'D:/out/NC2.opt' Toolpaths 'Fin
     End Sub
 
     <Fact>
-    Public Sub P2_ReadsProjectNamePathAndEntityLists()
+    Public Sub ReadsProjectNamePathAndEntityLists()
         Dim project = Open()
         Assert.Equal("Housing", project.Name)
         Assert.Equal(file.Replace("/", "\"), project.Fullpath)
@@ -84,7 +84,7 @@ NCPROGRAM 'NC2' Output 'D:/out/NC2.tap' Optional 'D:/out/NC2.opt' Toolpaths 'Fin
     End Sub
 
     <Fact>
-    Public Sub P3_MeasuresEntities()
+    Public Sub MeasuresEntities()
         Dim project = Open()
         Assert.Equal(New Double() {10, 20, 10, 20, 0, 5}, Size(project, EntityType.pmBoundary, "B2"))
         Assert.Equal(New Double() {0, 10, 0, 5, 0, 2}, Size(project, EntityType.pmPattern, "P1"))
@@ -97,7 +97,7 @@ NCPROGRAM 'NC2' Output 'D:/out/NC2.tap' Optional 'D:/out/NC2.opt' Toolpaths 'Fin
     End Sub
 
     <Fact>
-    Public Sub P4_BrowsesEntitiesToolpathSettingsAndRenames()
+    Public Sub BrowsesEntitiesToolpathSettingsAndRenames()
         Dim project = Open()
         Dim paths = project.Toolpaths
         Dim rough = paths(0)
@@ -133,7 +133,7 @@ NCPROGRAM 'NC2' Output 'D:/out/NC2.tap' Optional 'D:/out/NC2.opt' Toolpaths 'Fin
     End Sub
 
     <Fact>
-    Public Sub P5_ReadsAndSteersNCPrograms()
+    Public Sub ReadsAndSteersNCPrograms()
         Dim project = Open()
         Dim programs = project.NCprograms
         Assert.Equal(2, programs.Count)
@@ -163,7 +163,7 @@ NCPROGRAM 'NC2' Output 'D:/out/NC2.tap' Optional 'D:/out/NC2.opt' Toolpaths 'Fin
     End Sub
 
     <Fact>
-    Public Sub P6_ReadsToolpathAndNCProgramStatistics()
+    Public Sub ReadsToolpathAndNCProgramStatistics()
         Dim project = Open()
         Dim rough = project.Toolpaths(0).ToolpathStats
         Assert.Equal({250.0, 20, 30, 5, 305, 1800, 200, 2000, 2305, 12}, {rough.RapidLength, rough.PlungeLength, rough.RampLength, rough.OthersLength,
@@ -182,7 +182,7 @@ NCPROGRAM 'NC2' Output 'D:/out/NC2.tap' Optional 'D:/out/NC2.opt' Toolpaths 'Fin
     End Sub
 
     <Fact>
-    Public Sub P7_CreatesAndSketchesPatternsAndWorkplanes()
+    Public Sub CreatesAndSketchesPatternsAndWorkplanes()
         Dim project = Open()
         Dim patterns = project.Patterns
         Dim slot = patterns.CreatePattern()
@@ -230,7 +230,7 @@ NCPROGRAM 'NC2' Output 'D:/out/NC2.tap' Optional 'D:/out/NC2.opt' Toolpaths 'Fin
     End Sub
 
     <Fact>
-    Public Sub P8_EngravesTextIntoAPattern()
+    Public Sub EngravesTextIntoAPattern()
         Dim project = Open()
         Dim engraving = project.Patterns.CreatePattern()
         engraving.InsertSketch()

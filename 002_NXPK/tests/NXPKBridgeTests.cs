@@ -8,7 +8,7 @@ using static NXPKTests;
 public class NXPKBridgeTests
 {
     [Fact]
-    public void N6_ABodyCrossesToNXAndBack()
+    public void ABodyCrossesToNXAndBack()
     {
         var body = MakeCylinder(3).MakeSolidBody(0, 2);
         Assert.Equal(Tag.Null, body.NxTag);

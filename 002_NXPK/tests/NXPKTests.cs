@@ -14,7 +14,7 @@ public class NXPKTests
         Cylinder.Create(new CylinderSf { Point = Origin, Normal = Z, ReferenceDirection = X, Radius = radius });
 
     [Fact]
-    public void N1_EachSurfaceReadsBackItsForm()
+    public void EachSurfaceReadsBackItsForm()
     {
         var y = new Vector3D(0, 1, 0);
         var plane = new PlaneSf { Point = Origin, Normal = X, ReferenceDirection = y };
@@ -36,7 +36,7 @@ public class NXPKTests
     }
 
     [Fact]
-    public unsafe void N2_PointsAndVectors()
+    public unsafe void PointsAndVectors()
     {
         var coordinates = Point.CreatepPoint(new Point3D(1, -2, 3.5)).Coordinates;
         Assert.Equal((1.0, -2.0, 3.5), (coordinates.X, coordinates.Y, coordinates.Z));
@@ -63,7 +63,7 @@ public class NXPKTests
     }
 
     [Fact]
-    public void N3_EntityFacts()
+    public void EntityFacts()
     {
         var cylinder = MakeCylinder(1);
         Assert.Equal(CLASS_t.cyl, cylinder.Class);

@@ -7,7 +7,7 @@ using static NXPKTests;
 public class NXPKTopologyTests
 {
     [Fact]
-    public void N4_MakersBuildBodiesOnTheirSurfaces()
+    public void MakersBuildBodiesOnTheirSurfaces()
     {
         var cylinder = MakeCylinder(2);
         var body = cylinder.MakeSolidBody(-1, 4);
@@ -32,7 +32,7 @@ public class NXPKTopologyTests
     }
 
     [Fact]
-    public void N5_WalkACylinderBody()
+    public void WalkACylinderBody()
     {
         var body = MakeCylinder(2).MakeSolidBody(0, 5);
         Face side = body.FirstFace, bottom = side.Next, top = bottom.Next;
