@@ -177,8 +177,7 @@ Public Class Application
     End Function
 
     Public Function FindFile() As Boolean
-        Dim flag As Boolean = Me.Tag.FindFile()
-        Return flag
+        Return Me.Tag.FindFile()
     End Function
 
     ''' <summary>
@@ -231,8 +230,7 @@ Public Class Application
     ''' Blocks until the given time and returns True once it has been reached.
     ''' </summary>
     Public Function Wait(time As DateTime) As Boolean
-        Dim flag As Boolean = Me.Tag.Wait(time)
-        Return flag
+        Return Me.Tag.Wait(time)
     End Function
 End Class
 End Namespace

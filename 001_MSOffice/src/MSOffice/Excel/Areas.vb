@@ -10,9 +10,9 @@ Public Class Areas
     ''' </summary>
     Public ReadOnly Property Application As Application
         Get
-            Dim item As Object = Me.Tag.Application
-            If item Is Nothing Then Return Nothing
-            Return New Application(item)
+            Dim app As Object = Me.Tag.Application
+            If app Is Nothing Then Return Nothing
+            Return New Application(app)
         End Get
     End Property
 

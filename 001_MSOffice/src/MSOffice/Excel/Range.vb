@@ -235,9 +235,7 @@ Public Class Range
     End Function
 
     Public Sub Clear()
-        ' The return value is not used, and the local is cleared right away.
-        Dim result As Object = Tag.Clear()
-        result = Nothing
+        Tag.Clear()
     End Sub
 
     Public Sub ClearComments()
@@ -245,13 +243,11 @@ Public Class Range
     End Sub
 
     Public Sub ClearContents()
-        Dim result As Object = Tag.ClearContents()
-        result = Nothing
+        Tag.ClearContents()
     End Sub
 
     Public Sub ClearFormats()
-        Dim result As Object = Tag.ClearFormats()
-        result = Nothing
+        Tag.ClearFormats()
     End Sub
 
     Public Sub ClearHyperlinks()
@@ -259,23 +255,19 @@ Public Class Range
     End Sub
 
     Public Sub ClearNotes()
-        Dim result As Object = Tag.ClearNotes()
-        result = Nothing
+        Tag.ClearNotes()
     End Sub
 
     Public Sub ClearOutline()
-        Dim result As Object = Tag.ClearOutline()
-        result = Nothing
+        Tag.ClearOutline()
     End Sub
 
     Public Sub Copy(Optional destination As Range = Nothing)
         ' With no destination, the spreadsheet copies to the clipboard.
         If destination Is Nothing Then
-            Dim result As Object = Tag.Copy()
-            result = Nothing
+            Tag.Copy()
         Else
-            Dim result As Object = Tag.Copy(destination.Tag)
-            result = Nothing
+            Tag.Copy(destination.Tag)
         End If
     End Sub
 
@@ -302,8 +294,7 @@ Public Class Range
     End Sub
 
     Public Sub [Select]()
-        Dim result As Object = Tag.Select
-        result = Nothing
+        Tag.Select()
     End Sub
 
     Public Sub UnMerge()
