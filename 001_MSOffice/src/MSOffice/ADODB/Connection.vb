@@ -227,10 +227,9 @@ Public Class Connection
 	''' <remarks></remarks>
 	Public Function Execute(ByVal CommandText As String, Optional ByRef RecordsAffected As Object = Nothing,
 		  Optional ByVal Options As Integer = -1) As Boolean
-		Dim tr = _Connection.Execute(CommandText, RecordsAffected, Options)
 		' Returns True whenever ADO hands back a recordset object, even for commands that return
 		' no rows; failures raise instead of returning False.
-		Return (tr IsNot Nothing)
+		Return _Connection.Execute(CommandText, RecordsAffected, Options) IsNot Nothing
 	End Function
 #End Region
 
@@ -346,23 +345,23 @@ Public Class Connection
 	Private Shared Function GetSystemDriverList() As List(Of String)
 		Dim list As New List(Of String)
 		' is probably 32 bit on a 64 bit OS
-		Dim rgl As RegistryKey = Registry.LocalMachine.OpenSubKey("Software")
-		If Not rgl Is Nothing Then
-			rgl = rgl.OpenSubKey("ODBC")
-			If Not rgl Is Nothing Then
-				rgl = rgl.OpenSubKey("ODBCINST.INI")
-				If Not rgl Is Nothing Then
-					rgl = rgl.OpenSubKey("ODBC Drivers")
-					If Not rgl Is Nothing Then
+		Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey("Software")
+		If Not key Is Nothing Then
+			key = key.OpenSubKey("ODBC")
+			If Not key Is Nothing Then
+				key = key.OpenSubKey("ODBCINST.INI")
+				If Not key Is Nothing Then
+					key = key.OpenSubKey("ODBC Drivers")
+					If Not key Is Nothing Then
 						' Each value name under ODBC Drivers is one installed driver name.
-						For Each driver As String In rgl.GetValueNames()
+						For Each driver As String In key.GetValueNames()
 							list.Add(driver)
 						Next
 					End If
-					' When the ODBC Drivers key is absent, rgl is Nothing here, and the empty
+					' When the ODBC Drivers key is absent, key is Nothing here, and the empty
 					' Catch absorbs that along with any failure to close.
 					Try
-						rgl.Close()
+						key.Close()
 					Catch
 					End Try
 				End If
@@ -374,19 +373,18 @@ Public Class Connection
 	Private Shared Function GetOdbcDriverNames() As String()
 		Dim drivers As String() = Nothing
 		' The buffer length of 65535 matches cbufMax, the largest value a UShort can hold.
-		Dim ssz(0 To 65534) As Char
-		Dim ius As UShort
+		Dim buffer(0 To 65534) As Char
+		Dim length As UShort
 
 		'calling SQLGetInstalledDriversW function
-		Dim ret As Boolean = SQLGetInstalledDriversW(ssz, 65535, ius)
-		If ret Then
+		If SQLGetInstalledDriversW(buffer, 65535, length) Then
 			' The driver list is null-separated and ends with an extra null; copying one character
 			' less than the reported length drops the final terminator before splitting.
-			Dim Driver(0 To ius - 2) As Char
-			Array.Copy(ssz, Driver, ius - 1)
+			Dim driverChars(0 To length - 2) As Char
+			Array.Copy(buffer, driverChars, length - 1)
 			'array size is determined by calling method SQLGetInstalledDrivers()
 
-			drivers = (New String(Driver)).Split(vbNullChar)
+			drivers = (New String(driverChars)).Split(vbNullChar)
 		End If
 		' Stays Nothing when SQLGetInstalledDriversW reports failure.
 		Return drivers

@@ -101,16 +101,16 @@ Public Class Recordset
 	Public Function OpenByOrder(ByVal Source As String, order As String) As Boolean
 		Dim commandText As String
 		commandText = "SELECT * FROM " & Source & " ORDER BY " & order
-		' The cursor type is fixed as keyset (1) instead of coming from the caller, so moving
+		' The cursor type is fixed as keyset instead of coming from the caller, so moving
 		' backwards stays possible.
-		_Recordset.Open(commandText, , 1, 3)
+		_Recordset.Open(commandText, , CursorType.OpenKeyset, 3)
 		Return _Recordset.State <> 0
 	End Function
 
 	Public Function OpenByWhere(ByVal Source As String, where As String) As Boolean
 		Dim commandText As String
 		commandText = "SELECT * FROM " & Source & " WHERE " & where
-		_Recordset.Open(commandText, , 1, 3)
+		_Recordset.Open(commandText, , CursorType.OpenKeyset, 3)
 		Return _Recordset.State <> 0
 	End Function
 
@@ -121,7 +121,7 @@ Public Class Recordset
 		Dim commandText As String
 		' Only the ID column is selected, so reading any other field name on this recordset fails.
 		commandText = "SELECT ID FROM " & Source
-		_Recordset.Open(commandText, , 1, 3)
+		_Recordset.Open(commandText, , CursorType.OpenKeyset, 3)
 		Return _Recordset.State <> 0
 	End Function
 
