@@ -182,12 +182,9 @@ Namespace VELTELIO.PowerMILL
 		Public ReadOnly Property Name() As String
 			Get
 				Dim Result As Object = Nothing
-				Dim Returned As String
 
 				_pmapp.DoCommandEx("PRINT VALUE PROJECTNAME", Result)
-				Returned = Replace(CStr(Result), vbCrLf, "")
-
-				Return Returned
+				Return Replace(CStr(Result), vbCrLf, "")
 			End Get
 		End Property
 
@@ -295,15 +292,15 @@ Namespace VELTELIO.PowerMILL
 
 		Public Function GetActiveEntityName(ByVal EntityType As enumEntityType) As String
 			Dim Index As Integer
-			Dim Name() As String = Nothing
+			Dim Names() As String = Nothing
 			Dim ListLength As Integer
 
-			Call GetEntityList(EntityType, ListLength, Name, Index)
+			Call GetEntityList(EntityType, ListLength, Names, Index)
 
 			If Index = -1 Then
 				Return ""
 			Else
-				Return Name(Index)
+				Return Names(Index)
 			End If
 
 
@@ -316,13 +313,11 @@ Namespace VELTELIO.PowerMILL
 		''' </summary>
 		Public Sub GetEntityList(ByVal EntityType As enumEntityType, ByRef Number As Integer, ByRef List() As String, ByRef ActiveID As Integer)
 			Dim ID As String
-			Dim X As Integer
-			Dim Y As Integer
-			Dim Length As Integer
-			Dim EntList As String
+			Dim i As Integer
+			Dim CloseQuote As Integer
+			Dim OpenQuote As Integer
 			Dim EntArray() As String
 			Dim ListMessage As Object = Nothing
-			Dim bound As Integer
 			Dim Starloc As Integer
 
 			' The block type throws here, before the output parameters are reset, so the caller's
@@ -341,30 +336,28 @@ Namespace VELTELIO.PowerMILL
 
 			_pmapp.DoCommandEx("PRINT ENTITY " & ID, ListMessage)
 
-			EntList = ListMessage.ToString
 			' Splitting on CR alone leaves each LF at the start of the next piece; that shifts
 			' positions but not the quote and star checks, which compare positions within one
 			' line.
-			EntArray = EntList.Split(Char.Parse(ControlChars.Cr))
+			EntArray = ListMessage.ToString.Split(ControlChars.Cr)
 
-			bound = UBound(EntArray)
-			For X = LBound(EntArray) To bound
+			For i = LBound(EntArray) To UBound(EntArray)
 
-				Length = EntArray(X).IndexOf("'")
+				OpenQuote = EntArray(i).IndexOf("'")
 
-				If Length > 0 Then
+				If OpenQuote > 0 Then
 
-					Y = EntArray(X).LastIndexOf("'")
+					CloseQuote = EntArray(i).LastIndexOf("'")
 					' The name lies between the first and last quote, so quotes inside it are kept
 					' ("'a'b'" gives a'b). A line with a single quote is skipped.
-					If Y > Length Then
+					If CloseQuote > OpenQuote Then
 						ReDim Preserve List(Number)
-						List(Number) = EntArray(X).Substring(Length + 1, Y - Length - 1)
-						Starloc = EntArray(X).IndexOf("*")
+						List(Number) = EntArray(i).Substring(OpenQuote + 1, CloseQuote - OpenQuote - 1)
+						Starloc = EntArray(i).IndexOf("*")
 						' A star counts only when it comes before the opening quote, so a star
 						' inside a name does not mark it active; if several lines carry one, the
 						' last of them wins.
-						If Starloc <> -1 And Starloc < Length Then
+						If Starloc <> -1 And Starloc < OpenQuote Then
 							ActiveID = Number
 						End If
 						Number = Number + 1
@@ -387,7 +380,7 @@ Namespace VELTELIO.PowerMILL
 			Dim ReturnMessage As Object = Nothing
 			Dim ReturnedValue As String
 			Dim Split() As String
-			Dim i, j, k As Integer
+			Dim i, j As Integer
 
 			' Dialogs are off during the SIZE call and on again before parsing.
 			_pmapp.DoCommand("DIALOGS MESSAGE OFF")
@@ -418,9 +411,8 @@ Namespace VELTELIO.PowerMILL
 
 			ReDim Result(ReturnedValue.Length - 1)
 
-			k = Split.Length - 1
 			j = 0
-			For i = 0 To k
+			For i = 0 To Split.Length - 1
 				If Double.TryParse(Split(i), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, Result(j)) Then
 					j = j + 1
 				End If
@@ -453,19 +445,19 @@ Namespace VELTELIO.PowerMILL
 
 		Public Function GetLastCreatedEntityName(ByVal EntityType As enumEntityType) As String
 			Dim Index As Integer
-			Dim Name() As String = Nothing
+			Dim Names() As String = Nothing
 			Dim ListLength As Integer
 
 			' Throws for any Version of 6000 or more.
 			If _pmapp.Version >= 6000 Then Throw New Exception("Not supported in PowerMILL6.0")
 
-			Call GetEntityList(EntityType, ListLength, Name, Index)
+			Call GetEntityList(EntityType, ListLength, Names, Index)
 
 			' The final entry of the listing is returned, or "" when the listing is empty.
 			If (ListLength = 0) Then
 				Return ""
 			Else
-				Return Name(ListLength - 1)
+				Return Names(ListLength - 1)
 			End If
 
 		End Function
@@ -548,13 +540,13 @@ Namespace VELTELIO.PowerMILL
 		End Function
 
 		Public Function ToArry() As NCprogram()
-			Dim ncar(names.Length - 1) As NCprogram
+			Dim result(names.Length - 1) As NCprogram
 			Dim i As Integer
 
 			For i = 0 To names.Length - 1
-				ncar(i) = New NCprogram(_pmapp, names(i))
+				result(i) = New NCprogram(_pmapp, names(i))
 			Next
-			Return ncar
+			Return result
 		End Function
 
 		''' <summary>
@@ -564,24 +556,24 @@ Namespace VELTELIO.PowerMILL
 		Public Sub Refresh()
 			Try
 				Dim ret As Object = Nothing
-				Dim reta() As String
+				Dim lines() As String
 				Dim i As Integer
 				Dim startind, endind As Integer
 				_pmapp.DoCommandEx("PRINT ENTITY NCPROGRAM", ret)
-				reta = Split(CType(ret, String), vbCrLf)
+				lines = Split(CType(ret, String), vbCrLf)
 				i = 0
 				intActive = -1
 				names = New String() {}
-				For m As Integer = 1 To reta.Length - 1
-					startind = InStr(reta(m), "'")
-					endind = InStrRev(reta(m), "'")
+				For m As Integer = 1 To lines.Length - 1
+					startind = InStr(lines(m), "'")
+					endind = InStrRev(lines(m), "'")
 					If startind > 0 And endind > 0 And endind > startind Then
 						i = i + 1
 						ReDim Preserve names(i - 1)
-						names(i - 1) = Mid(reta(m), startind + 1, endind - startind - 1)
+						names(i - 1) = Mid(lines(m), startind + 1, endind - startind - 1)
 						' InStr is 1-based, so 0 means not found. In "* 'NC1'" startind is 3 and
 						' endind is 7, and Mid(s, 4, 3) gives NC1.
-						If InStr(reta(m), "*") > 0 And InStr(reta(m), "*") < startind Then
+						If InStr(lines(m), "*") > 0 And InStr(lines(m), "*") < startind Then
 							intActive = i - 1
 						End If
 					End If

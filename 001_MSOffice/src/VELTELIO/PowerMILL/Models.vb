@@ -35,16 +35,16 @@ Namespace VELTELIO.PowerMILL
                 _pmapp.DoCommandEx("SIZE MODEL", message)
                 ' Matches signed integers and decimals, for example "-12", "3.5" and "-.25".
                 Dim rx As New Regex("-?\d+\.?\d*|-?\.\d+")
-                Dim value As MatchCollection = rx.Matches(message)
+                Dim matches As MatchCollection = rx.Matches(message)
                 ' Only the first six numbers are used, in the order they appear in the reply. Val
                 ' reads each match with a point as the decimal sign, whatever the culture.
-                If value.Count >= 6 Then
-                    size(0) = Val(value.Item(0).Value)
-                    size(1) = Val(value.Item(1).Value)
-                    size(2) = Val(value.Item(2).Value)
-                    size(3) = Val(value.Item(3).Value)
-                    size(4) = Val(value.Item(4).Value)
-                    size(5) = Val(value.Item(5).Value)
+                If matches.Count >= 6 Then
+                    size(0) = Val(matches.Item(0).Value)
+                    size(1) = Val(matches.Item(1).Value)
+                    size(2) = Val(matches.Item(2).Value)
+                    size(3) = Val(matches.Item(3).Value)
+                    size(4) = Val(matches.Item(4).Value)
+                    size(5) = Val(matches.Item(5).Value)
                 Else
                     MsgBox("取模型尺寸错误")
                 End If

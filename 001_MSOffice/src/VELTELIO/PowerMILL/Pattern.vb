@@ -187,13 +187,13 @@ Public Class Pattern
         ' ends segments; it neither opens nor closes a sketch, so InsertSketch should come before
         ' it and QuitSketch after. pt needs at least three elements. An empty string draws
         ' nothing, and a Nothing string fails on .Length.
-        For p1 = 0 To TextString.Length - 1
+        For i = 0 To TextString.Length - 1
             ' Character i starts at pt(0) + i * Weight, so Weight is both the horizontal scale and
             ' the advance per character. Most glyphs stay within 0 to 0.667 of Weight, which
             ' leaves about a third of the cell as the gap. Example: pt = (10, 5, 0), Weight 2,
             ' Height 4. The third character (index 2) has x = 14, and the top of its "1" stem
             ' lands at (14 + 0.3335 * 2, 5 + 1.0 * 4) = (14.667, 9).
-            Dim x = pt(0) + p1 * Weight
+            Dim x = pt(0) + i * Weight
             ' y is the baseline and z stays the same for the whole string. Height scales only the
             ' vertical offsets, which run from 0 at the baseline to 1.0 at cap height.
             Dim y = pt(1)
@@ -201,7 +201,7 @@ Public Class Pattern
             ' UCase makes lower-case letters use the capital shapes. A character with no Case,
             ' such as a space, adds no points but still takes up its Weight of advance, because x
             ' comes from the index and not from what has been drawn.
-            Select Case UCase(TextString(p1))
+            Select Case UCase(TextString(i))
                 ' Two strokes: the flag and stem, then the foot. Without the EndSegment between
                 ' them, the stem bottom would be joined to the foot's left end.
                 Case "1"

@@ -105,10 +105,8 @@ Public Class NCprogram
    _outputfile = Replace(Trim(Mid(strs(2), InStr(strs(2), " "))), "/", "\")
    _optionalfile = Trim(Mid(strs(3), InStr(strs(3), " ")))
    For i As Integer = 0 To strs.Length - 11
-    Dim strs2() As String
     ' Only the first tab-separated field of a toolpath line is kept as its name.
-    strs2 = Split(strs(i + 7), vbTab)
-    nctoolpath(i) = Trim(strs2(0))
+    nctoolpath(i) = Trim(Split(strs(i + 7), vbTab)(0))
    Next
    Dim Statsstr() As String
    ' The status is replaced only when that line splits into exactly two parts on ":"; otherwise it

@@ -26,11 +26,11 @@ Public Class Patterns
     Public Function CreatePattern() As VELTELIO.PowerMILL.Pattern
         ' Snapshot the existing items first, so the one added by the command can be told apart
         ' afterwards.
-        Dim alNames As New ArrayList()
+        Dim existing As New ArrayList()
         Dim pattern As VELTELIO.PowerMILL.Pattern = Nothing
         Dim count_a As Integer
         For count_a = 0 To _Patterns.Count - 1
-            alNames.Add(_Patterns.Item(count_a))
+            existing.Add(_Patterns.Item(count_a))
         Next
         _pmapp.DoCommand("CREATE PATTERN ;")
 
@@ -39,7 +39,7 @@ Public Class Patterns
         For count_b As Integer = 0 To _Patterns.Count - 1
             ' This relies on IndexOf treating an item already present as equal to the same item
             ' fetched earlier.
-            If alNames.IndexOf(_Patterns.Item(count_b)) = -1 Then
+            If existing.IndexOf(_Patterns.Item(count_b)) = -1 Then
                 pattern = New VELTELIO.PowerMILL.Pattern(_pmapp, _Patterns.Item(count_b))
             End If
         Next
@@ -47,11 +47,11 @@ Public Class Patterns
     End Function
     Public Function ToArry() As VELTELIO.PowerMILL.Pattern()
         ' The upper bound is Count - 1, so an empty collection gives a zero-length array.
-        Dim resutl(_Patterns.Count - 1) As VELTELIO.PowerMILL.Pattern
+        Dim result(_Patterns.Count - 1) As VELTELIO.PowerMILL.Pattern
         For count_a As Integer = 0 To _Patterns.Count - 1
-            resutl(count_a) = New VELTELIO.PowerMILL.Pattern(_pmapp, _Patterns.Item(count_a))
+            result(count_a) = New VELTELIO.PowerMILL.Pattern(_pmapp, _Patterns.Item(count_a))
         Next
-        Return resutl
+        Return result
     End Function
     Public Function AskObject() As Object
         Return _Patterns
@@ -286,22 +286,22 @@ Public Class Toolpath
     End Property
     Public Function AskPathSize() As Double()
         Dim pathSizes(5) As Double
-        Dim strValue As Object = Nothing
-        ' The command output comes back through strValue as text.
-        _pmapp.DoCommandEx("SIZE TOOLPATH '" & _Toolpath.Name & "'", strValue)
+        Dim reply As Object = Nothing
+        ' The command output comes back through reply as text.
+        _pmapp.DoCommandEx("SIZE TOOLPATH '" & _Toolpath.Name & "'", reply)
         ' Matches signed integers and decimals, including forms with a leading dot. For example,
         ' "X -10.5 to .25" yields -10.5 and .25.
-        Dim checkstrValue As Regex = New Regex("-?\d+\.?\d*|-?\.\d+")
-        Dim checkstrValueMatch As MatchCollection = checkstrValue.Matches(CStr(strValue))
+        Dim rx As Regex = New Regex("-?\d+\.?\d*|-?\.\d+")
+        Dim matches As MatchCollection = rx.Matches(CStr(reply))
         ' Only the first six numbers are used, in the order they appear. Any extra numbers are
         ' ignored.
-        If (checkstrValueMatch.Count >= 6) Then
-            pathSizes(0) = Val(checkstrValueMatch(0).Value)
-            pathSizes(1) = Val(checkstrValueMatch(1).Value)
-            pathSizes(2) = Val(checkstrValueMatch(2).Value)
-            pathSizes(3) = Val(checkstrValueMatch(3).Value)
-            pathSizes(4) = Val(checkstrValueMatch(4).Value)
-            pathSizes(5) = Val(checkstrValueMatch(5).Value)
+        If (matches.Count >= 6) Then
+            pathSizes(0) = Val(matches(0).Value)
+            pathSizes(1) = Val(matches(1).Value)
+            pathSizes(2) = Val(matches(2).Value)
+            pathSizes(3) = Val(matches(3).Value)
+            pathSizes(4) = Val(matches(4).Value)
+            pathSizes(5) = Val(matches(5).Value)
         Else
             ' With fewer than six numbers, a message naming the toolpath is shown and all six
             ' entries stay 0.

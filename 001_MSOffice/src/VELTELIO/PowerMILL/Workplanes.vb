@@ -17,16 +17,16 @@ Namespace VELTELIO.PowerMILL
         ''' missing from the snapshot. Returns Nothing if the command added none.
         ''' </summary>
         Public Function CreateWorkplane() As Workplane
-            Dim vallist As New ArrayList()
+            Dim existing As New ArrayList()
             CreateWorkplane = Nothing
             For i As Integer = 0 To _workplanes.Count - 1
-                vallist.Add(_workplanes.Item(i))
+                existing.Add(_workplanes.Item(i))
             Next
             _pmapp.DoCommand("CREATE WORKPLANE ;")
             ' Count is read again here, so the loop covers the items added by the command.
             For i As Integer = 0 To _workplanes.Count - 1
                 ' ArrayList.IndexOf compares items with Equals.
-                If vallist.IndexOf(_workplanes.Item(i)) = -1 Then
+                If existing.IndexOf(_workplanes.Item(i)) = -1 Then
                     CreateWorkplane = New Workplane(_pmapp, _workplanes.Item(i))
                 End If
             Next
