@@ -16,7 +16,7 @@ namespace NXPK
         /// </summary>
         public static implicit operator Assembly(PK.ASSEMBLY_t psEntity)
         {
-            return (psEntity != PK.ASSEMBLY_t.@null ? new Assembly(psEntity) : (Assembly)null);
+            return psEntity != PK.ASSEMBLY_t.@null ? new Assembly(psEntity) : null;
         }
         #endregion
 

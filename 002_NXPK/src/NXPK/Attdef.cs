@@ -10,7 +10,7 @@ namespace NXPK
         public static implicit operator Attdef(ATTDEF_t psEntity)
         {
             // A null tag becomes a null reference. Otherwise a new wrapper is made on each call.
-            return (int)psEntity != (int)ATTDEF_t.@null ? new Attdef((int)psEntity) : null;
+            return psEntity != ATTDEF_t.@null ? new Attdef(psEntity) : null;
         }
         public static implicit operator ATTDEF_t(Attdef entity)
         {

@@ -13,7 +13,7 @@ namespace NXPK
         /// </summary>
         public static implicit operator Attrib(ATTRIB_t psEntity)
         {
-            return (int)psEntity != (int)ATTRIB_t.@null ? new Attrib((int)psEntity) : null;
+            return psEntity != ATTRIB_t.@null ? new Attrib(psEntity) : null;
         }
         public static implicit operator ATTRIB_t(Attrib entity)
         {

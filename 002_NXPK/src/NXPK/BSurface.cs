@@ -22,7 +22,7 @@ namespace NXPK
         {
             // The handle converts to int implicitly here; any non-null tag is wrapped without
             // asking the kernel whether it really is a B-spline surface.
-            return psEntity != PK.BSURF_t.@null ? new BSurface(psEntity) : (BSurface)null;
+            return psEntity != PK.BSURF_t.@null ? new BSurface(psEntity) : null;
         }
 
         #endregion

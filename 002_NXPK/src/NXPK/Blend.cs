@@ -11,7 +11,7 @@ namespace NXPK
         {
             // BLENDSF_t.@null gives null. Each other handle gives a new Blend, equal to another
             // only by Tag and type.
-            return (int)psEntity != (int)BLENDSF_t.@null ? new Blend((int)psEntity) : null;
+            return psEntity != BLENDSF_t.@null ? new Blend(psEntity) : null;
         }
         public static implicit operator BLENDSF_t(Blend entity)
         {

@@ -24,12 +24,12 @@ namespace NXPK
             {
                 // The options struct is built through its constructor with true. Each property
                 // read queries the kernel afresh and allocates a new array.
-                BODY.ask_children_o_t keepBoundaries = new BODY.ask_children_o_t(true);
+                BODY.ask_children_o_t options = new BODY.ask_children_o_t(true);
                 int nChildren;
                 BODY_t* children;
                 // The kernel allocates the children buffer; it is freed below once the handles are
                 // wrapped.
-                var code = BODY.ask_children(this, &keepBoundaries, &nChildren, &children);
+                var code = BODY.ask_children(this, &options, &nChildren, &children);
                 PKException.TryCreate(code);
                 // Passing true frees the kernel buffer, so the kernel list is never kept; an empty
                 // list gives an empty array.
@@ -213,9 +213,9 @@ namespace NXPK
             get
             {
                 // The parent query is passed an options struct constructed with true.
-                BODY.ask_parent_o_t bSkipLeaf = new BODY.ask_parent_o_t(true);
+                BODY.ask_parent_o_t options = new BODY.ask_parent_o_t(true);
                 PK.BODY_t psParent;
-                PK.ERROR.code_t code = PK.BODY.ask_parent(this, &bSkipLeaf, &psParent);
+                PK.ERROR.code_t code = PK.BODY.ask_parent(this, &options, &psParent);
                 PKException.TryCreate(code);
                 // A null parent handle gives a null Body.
                 return psParent;
@@ -262,7 +262,7 @@ namespace NXPK
         public static implicit operator Body(PK.BODY_t psEntity)
         {
             // A null handle gives a null Body; a non-null tag is wrapped without a class check.
-            return psEntity != PK.BODY_t.@null ? new Body(psEntity) : (Body)null;
+            return psEntity != PK.BODY_t.@null ? new Body(psEntity) : null;
         }
 
         /// <summary>

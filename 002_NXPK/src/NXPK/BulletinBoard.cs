@@ -13,7 +13,7 @@ namespace NXPK
 
         public static implicit operator BulletinBoard(BB_t psEntity)
         {
-            return (int)psEntity != (int)BB_t.@null ? new BulletinBoard((int)psEntity) : null;
+            return psEntity != BB_t.@null ? new BulletinBoard(psEntity) : null;
         }
         public static implicit operator BB_t(BulletinBoard entity)
         {

@@ -85,7 +85,7 @@ namespace NXPK
         /// </summary>
         public static implicit operator Cone(CONE_t psEntity)
         {
-            return psEntity != CONE_t.@null ? new Cone(psEntity) : (Cone)null;
+            return psEntity != CONE_t.@null ? new Cone(psEntity) : null;
         }
 
         #endregion

@@ -70,7 +70,7 @@ namespace NXPK
         public static implicit operator Cylinder(PK.CYL_t psEntity)
         {
             // A null handle gives a null wrapper; other handles are wrapped without a class check.
-            return psEntity != PK.CYL_t.@null ? new Cylinder(psEntity) : (Cylinder)null;
+            return psEntity != PK.CYL_t.@null ? new Cylinder(psEntity) : null;
         }
 
         #endregion

@@ -60,13 +60,13 @@ namespace NXPK
 			{
 				unsafe
 				{
-					int pos;
+					int nFaces;
 					PK.FACE_t* facesPtr = null;
-					PK.ERROR.code_t err = PK.EDGE.ask_faces(Tag, &pos, &facesPtr);
+					PK.ERROR.code_t err = PK.EDGE.ask_faces(Tag, &nFaces, &facesPtr);
 					PKException.TryCreate(err);
 					// The kernel allocates the face array; passing true frees it after the tags
 					// are copied out.
-					return Face.GetArrayFromPtr(facesPtr, pos, true);
+					return Face.GetArrayFromPtr(facesPtr, nFaces, true);
 				}
 			}
 		}
@@ -157,8 +157,8 @@ namespace NXPK
 		{
 			unsafe
 			{
-				var ptrOptions = PK.Math.AskRadiansOfAngle(angleTolerance);
-				PK.EDGE.ask_convexity_o_t convexityOptions = ptrOptions <= 0.0? new PK.EDGE.ask_convexity_o_t(false, 0.00) : new PK.EDGE.ask_convexity_o_t(true, ptrOptions);
+				var toleranceRadians = PK.Math.AskRadiansOfAngle(angleTolerance);
+				PK.EDGE.ask_convexity_o_t convexityOptions = toleranceRadians <= 0.0? new PK.EDGE.ask_convexity_o_t(false, 0.00) : new PK.EDGE.ask_convexity_o_t(true, toleranceRadians);
 				PK.EDGE.convexity_t convexity;
 				PK.ERROR.code_t err = PK.EDGE.ask_convexity(Tag, &convexityOptions, &convexity);
 				PKException.TryCreate(err);
@@ -171,10 +171,10 @@ namespace NXPK
 		{
 			unsafe
 			{
-				PK.EDGE.ask_type_t askTypePtr;
-				PK.ERROR.code_t err = PK.EDGE.ask_type(Tag, &askTypePtr);
+				PK.EDGE.ask_type_t askType;
+				PK.ERROR.code_t err = PK.EDGE.ask_type(Tag, &askType);
 				PKException.TryCreate(err);
-				return new EdgeType(askTypePtr);
+				return new EdgeType(askType);
 			}
 		}
 

@@ -65,11 +65,11 @@ namespace NXPK
         {
             get
             {
-                PARTITION_t part;
-                ERROR.code_t errCode = ENTITY.ask_partition((ENTITY_t)this.Tag, &part);
+                PARTITION_t partition;
+                ERROR.code_t errCode = ENTITY.ask_partition((ENTITY_t)this.Tag, &partition);
                 PKException.TryCreate(errCode);
                 // A null partition handle becomes null through Partition's operator.
-                return (Partition) part;
+                return (Partition) partition;
             }
         }
         
@@ -123,17 +123,16 @@ namespace NXPK
         }
 
         /// <summary>
-        /// Each Is* property asks the kernel on every read. The local isEntity holds that answer,
-        /// not whether this object is an entity.
+        /// Each Is* property asks the kernel on every read.
         /// </summary>
         public unsafe bool IsCurve
         {
             get
             {
-                LOGICAL_t isEntity;
-                ERROR.code_t errCode = ENTITY.is_curve((ENTITY_t)this.Tag, &isEntity);
+                LOGICAL_t isCurve;
+                ERROR.code_t errCode = ENTITY.is_curve((ENTITY_t)this.Tag, &isCurve);
                 PKException.TryCreate(errCode);
-                return (bool)isEntity;
+                return (bool)isCurve;
             }
         }
         
@@ -141,10 +140,10 @@ namespace NXPK
         {
             get
             {
-                LOGICAL_t isEntity;
-                ERROR.code_t errCode = ENTITY.is_geom((ENTITY_t)this.Tag, &isEntity);
+                LOGICAL_t isGeom;
+                ERROR.code_t errCode = ENTITY.is_geom((ENTITY_t)this.Tag, &isGeom);
                 PKException.TryCreate(errCode);
-                return (bool) isEntity;
+                return (bool) isGeom;
             }
         }
         
@@ -152,10 +151,10 @@ namespace NXPK
         {
             get
             {
-                LOGICAL_t isEntity;
-                ERROR.code_t errCode = ENTITY.is_part((ENTITY_t)this.Tag, &isEntity);
+                LOGICAL_t isPart;
+                ERROR.code_t errCode = ENTITY.is_part((ENTITY_t)this.Tag, &isPart);
                 PKException.TryCreate(errCode);
-                return (bool)isEntity;
+                return (bool)isPart;
             }
         }
         
@@ -163,10 +162,10 @@ namespace NXPK
         {
             get
             {
-                LOGICAL_t isEntity;
-                ERROR.code_t errCode = ENTITY.is_surf((ENTITY_t)this.Tag, &isEntity);
+                LOGICAL_t isSurface;
+                ERROR.code_t errCode = ENTITY.is_surf((ENTITY_t)this.Tag, &isSurface);
                 PKException.TryCreate(errCode);
-                return (bool)isEntity;
+                return (bool)isSurface;
             }
         }
         
@@ -174,16 +173,16 @@ namespace NXPK
         {
             get
             {
-                LOGICAL_t isEntity;
-                ERROR.code_t errCode = ENTITY.is_topol((ENTITY_t)this.Tag, &isEntity);
+                LOGICAL_t isTopol;
+                ERROR.code_t errCode = ENTITY.is_topol((ENTITY_t)this.Tag, &isTopol);
                 PKException.TryCreate(errCode);
-                return (bool)isEntity;
+                return (bool)isTopol;
             }
         }
 
         public static implicit operator Entity(ENTITY_t psEntity)
         {
-            return (int)psEntity != (int)ENTITY_t.@null ? new Entity((int)psEntity) : null;
+            return psEntity != ENTITY_t.@null ? new Entity(psEntity) : null;
         }
         public static implicit operator ENTITY_t(Entity entity)
         {

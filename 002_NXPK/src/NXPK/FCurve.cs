@@ -11,7 +11,7 @@ namespace NXPK
         {
             // A null kernel tag gives null. Any other tag gets a new wrapper on each call, equal
             // by Tag but not the same reference.
-            return (int)psEntity != (int)FCURVE_t.@null ? new FCurve((int)psEntity) : null;
+            return psEntity != FCURVE_t.@null ? new FCurve(psEntity) : null;
         }
         public static implicit operator FCURVE_t(FCurve entity)
         {

@@ -20,10 +20,10 @@ namespace NXPK
 			{
 				unsafe
 				{
-					PK.BODY_t bodyPtr;
-					PK.ERROR.code_t err = PK.FACE.ask_body(Tag, &bodyPtr);
+					PK.BODY_t body;
+					PK.ERROR.code_t err = PK.FACE.ask_body(Tag, &body);
 					PKException.TryCreate(err);
-					return bodyPtr;
+					return body;
 				}
 			}
 		}
@@ -34,12 +34,12 @@ namespace NXPK
 			{
 				unsafe
 				{
-					int pos;
+					int nEdges;
 					PK.EDGE_t* edgesPtr;
-					PK.ERROR.code_t err = PK.FACE.ask_edges(Tag, &pos, &edgesPtr);
+					PK.ERROR.code_t err = PK.FACE.ask_edges(Tag, &nEdges, &edgesPtr);
 					PKException.TryCreate(err);
 					// The edge buffer belongs to the kernel and is freed once copied.
-					return Edge.GetArrayFromPtr(edgesPtr, pos, true);
+					return Edge.GetArrayFromPtr(edgesPtr, nEdges, true);
 				}
 			}
 		}
@@ -50,11 +50,11 @@ namespace NXPK
 			{
 				unsafe
 				{
-					PK.LOOP_t loopPtr;
-					PK.ERROR.code_t err = PK.FACE.ask_first_loop(Tag, &loopPtr);
+					PK.LOOP_t firstLoop;
+					PK.ERROR.code_t err = PK.FACE.ask_first_loop(Tag, &firstLoop);
 					PKException.TryCreate(err);
 					// A face without loops gives a null tag, which converts to a null Loop.
-					return loopPtr;
+					return firstLoop;
 				}
 			}
 		}
@@ -64,11 +64,11 @@ namespace NXPK
 			{
 				unsafe
 				{
-					int pos;
+					int nLoops;
 					PK.LOOP_t* loopsPtr;
-					PK.ERROR.code_t err = PK.FACE.ask_loops(Tag, &pos, &loopsPtr);
+					PK.ERROR.code_t err = PK.FACE.ask_loops(Tag, &nLoops, &loopsPtr);
 					PKException.TryCreate(err);
-					return Loop.GetArrayFromPtr(loopsPtr, pos, true);
+					return Loop.GetArrayFromPtr(loopsPtr, nLoops, true);
 				}
 			}
 		}
@@ -94,14 +94,14 @@ namespace NXPK
 				{
 					// The kernel writes the shells on the face's two sides; the second is kept
 					// only when it is non-null and differs from the first.
-					PK.SHELL_t[] shellsPtr = new PK.SHELL_t[2];
-					fixed (PK.SHELL_t* ptr = shellsPtr)
+					PK.SHELL_t[] shells = new PK.SHELL_t[2];
+					fixed (PK.SHELL_t* ptr = shells)
 					{
 						PK.ERROR.code_t err = PK.FACE.ask_shells(Tag, ptr);
 						PKException.TryCreate(err);
 					}
 					// When both sides lie in one shell this returns a single element.
-					return shellsPtr[1] != PK.SHELL_t.@null && shellsPtr[1] != shellsPtr[0] ? new[] { (Shell)shellsPtr[0], (Shell)shellsPtr[1] } : new[] { (Shell)shellsPtr[0] };
+					return shells[1] != PK.SHELL_t.@null && shells[1] != shells[0] ? new[] { (Shell)shells[0], (Shell)shells[1] } : new[] { (Shell)shells[0] };
 				}
 			}
 		}
@@ -125,9 +125,9 @@ namespace NXPK
 			{
 				unsafe
 				{
-					PK.SURF_t surfPtr;
-					PKException.TryCreate(PK.FACE.ask_surf(Tag, &surfPtr));
-					return surfPtr;
+					PK.SURF_t surf;
+					PKException.TryCreate(PK.FACE.ask_surf(Tag, &surf));
+					return surf;
 				}
 			}
 		}
@@ -146,10 +146,10 @@ namespace NXPK
 		{
 			unsafe
 			{
-				PK.SURF_t surfacePtr;
+				PK.SURF_t surf;
 				PK.LOGICAL_t isReversed;
-				PKException.TryCreate(PK.FACE.ask_oriented_surf(Tag, &surfacePtr, &isReversed));
-				surface = surfacePtr;
+				PKException.TryCreate(PK.FACE.ask_oriented_surf(Tag, &surf, &isReversed));
+				surface = surf;
 				return isReversed;
 			}
 		}
@@ -171,9 +171,9 @@ namespace NXPK
 				// The option is constructed with true; its meaning comes from the kernel option
 				// struct.
 				PK.FACE.find_outer_loop_o_t options = new PK.FACE.find_outer_loop_o_t(true);
-				PK.LOOP_t outerLoopPtr;
-				PKException.TryCreate(PK.FACE.find_outer_loop(Tag, &options, &outerLoopPtr));
-				return outerLoopPtr;
+				PK.LOOP_t outerLoop;
+				PKException.TryCreate(PK.FACE.find_outer_loop(Tag, &options, &outerLoop));
+				return outerLoop;
 			}
 		}
 
@@ -184,11 +184,10 @@ namespace NXPK
 		{
 			unsafe
 			{
-				PK.LOGICAL_t vertexConnectedPtr = vertexConnected;
 				int n_faces = faces.Length;
 				// Passes the wrappers as a native array of tags; faces must not be null.
 				var facesPtr = GetPtrFromArray(faces);
-				PK.FACE.ask_faces_adjacent_o_t options = new PK.FACE.ask_faces_adjacent_o_t(vertexConnectedPtr);
+				PK.FACE.ask_faces_adjacent_o_t options = new PK.FACE.ask_faces_adjacent_o_t(vertexConnected);
 				int num_adjacent_faces;
 				PK.FACE_t* adjacent_faces;
 				PKException.TryCreate(PK.FACE.ask_faces_adjacent(n_faces, facesPtr, &options, &num_adjacent_faces, &adjacent_faces));

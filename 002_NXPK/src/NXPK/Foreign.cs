@@ -20,7 +20,7 @@ namespace NXPK
         /// </summary>
         public static implicit operator Foreign(PK.FSURF_t psEntity)
         {
-            return psEntity != PK.FSURF_t.@null ? new Foreign(psEntity) : (Foreign)null;
+            return psEntity != PK.FSURF_t.@null ? new Foreign(psEntity) : null;
         }
 
         #endregion

@@ -12,7 +12,7 @@ namespace NXPK
 
         public static implicit operator Geom(GEOM_t psEntity)
         {
-            return (int)psEntity != (int)GEOM_t.@null ? new Geom((int)psEntity) : null;
+            return psEntity != GEOM_t.@null ? new Geom(psEntity) : null;
         }
         public static implicit operator GEOM_t(Geom entity)
         {

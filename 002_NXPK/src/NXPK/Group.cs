@@ -9,7 +9,7 @@ namespace NXPK
 
         public static implicit operator Group(GROUP_t psEntity)
         {
-            return (int)psEntity != (int)GROUP_t.@null ? new Group((int)psEntity) : null;
+            return psEntity != GROUP_t.@null ? new Group(psEntity) : null;
         }
         public static implicit operator GROUP_t(Group entity)
         {

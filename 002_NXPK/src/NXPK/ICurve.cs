@@ -9,7 +9,7 @@ namespace NXPK
 
         public static implicit operator ICurve(ICURVE_t psEntity)
         {
-            return (int)psEntity != (int)ICURVE_t.@null ? new ICurve((int)psEntity) : null;
+            return psEntity != ICURVE_t.@null ? new ICurve(psEntity) : null;
         }
         public static implicit operator ICURVE_t(ICurve entity)
         {

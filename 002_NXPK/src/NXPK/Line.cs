@@ -9,7 +9,7 @@ namespace NXPK
 
         public static implicit operator Line(LINE_t psEntity)
         {
-            return (int)psEntity != (int)LINE_t.@null ? new Line((int)psEntity) : null;
+            return psEntity != LINE_t.@null ? new Line(psEntity) : null;
         }
         public static implicit operator LINE_t(Line entity)
         {

@@ -12,7 +12,7 @@ namespace NXPK
 
         public static implicit operator Mark(MARK_t psEntity)
         {
-            return (int)psEntity != (int)MARK_t.@null ? new Mark((int)psEntity) : null;
+            return psEntity != MARK_t.@null ? new Mark(psEntity) : null;
         }
         public static implicit operator MARK_t(Mark entity)
         {

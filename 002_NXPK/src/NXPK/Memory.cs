@@ -14,7 +14,7 @@ namespace NXPK
         public static implicit operator Memory(MEMORY_t psEntity)
         {
             // A null handle maps to null. Otherwise a new wrapper is made on each call.
-            return (int)psEntity != (int)MEMORY_t.@null ? new Memory((int)psEntity) : null;
+            return psEntity != MEMORY_t.@null ? new Memory(psEntity) : null;
         }
         public static implicit operator MEMORY_t(Memory entity)
         {

@@ -24,7 +24,7 @@ namespace NXPK
         /// </summary>
         public static implicit operator Offset(OFFSET_t psEntity)
         {
-            return psEntity != OFFSET_t.@null ? new Offset(psEntity) : (Offset)null;
+            return psEntity != OFFSET_t.@null ? new Offset(psEntity) : null;
         }
 
         #endregion

@@ -18,7 +18,7 @@ namespace NXPK
         public static void TryCreate(ERROR.code_t errCode)
         {
             int code = (int)errCode;
-            if (code != 0)
+            if (errCode != ERROR.code_t.no_errors)
             {
                 var message = $"{code}".Replace('_', ' ');
                 throw new PKException(code, message);

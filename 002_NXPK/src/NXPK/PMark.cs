@@ -12,7 +12,7 @@ namespace NXPK
 
         public static implicit operator PMark(PMARK_t psEntity)
         {
-            return (int)psEntity != (int)PMARK_t.@null ? new PMark((int)psEntity) : null;
+            return psEntity != PMARK_t.@null ? new PMark(psEntity) : null;
         }
         public static implicit operator PMARK_t(PMark entity)
         {

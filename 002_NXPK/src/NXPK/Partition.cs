@@ -12,7 +12,7 @@ namespace NXPK
 
         public static implicit operator Partition(PARTITION_t psEntity)
         {
-            return (int)psEntity != (int)PARTITION_t.@null ? new Partition((int)psEntity) : null;
+            return psEntity != PARTITION_t.@null ? new Partition(psEntity) : null;
         }
         public static implicit operator PARTITION_t(Partition entity)
         {

@@ -93,7 +93,7 @@ namespace NXPK
         /// </summary>
         public static implicit operator Plane(PK.PLANE_t psEntity)
         {
-            return psEntity != PK.PLANE_t.@null ? new Plane(psEntity) : (Plane)null;
+            return psEntity != PK.PLANE_t.@null ? new Plane(psEntity) : null;
         }
 
         #endregion

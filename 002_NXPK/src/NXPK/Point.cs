@@ -73,7 +73,7 @@ namespace NXPK
 
         public static implicit operator Point(POINT_t psEntity)
         {
-            return (int)psEntity != (int)POINT_t.@null ? new Point((int)psEntity) : null;
+            return psEntity != POINT_t.@null ? new Point(psEntity) : null;
         }
         public static implicit operator POINT_t(Point entity)
         {

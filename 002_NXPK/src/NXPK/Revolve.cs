@@ -23,13 +23,13 @@ namespace NXPK
             // copied.
             SPUN_sf_t revolveSf;
             PKException.TryCreate(SPUN.ask(this, &revolveSf));
-            RevolveSf shellSf = new RevolveSf();
+            RevolveSf s = new RevolveSf();
             // The curve comes back as a kernel handle and goes through the curve wrapper's
             // conversion.
-            shellSf.Curve = revolveSf.curve;
-            shellSf.Point = revolveSf.axis.location;
-            shellSf.Normal = revolveSf.axis.axis;
-            return shellSf;
+            s.Curve = revolveSf.curve;
+            s.Point = revolveSf.axis.location;
+            s.Normal = revolveSf.axis.axis;
+            return s;
         }
 
         #region 从psEntity创建一个entity

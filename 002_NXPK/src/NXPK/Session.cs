@@ -13,7 +13,7 @@ namespace NXPK
         public static implicit operator Session(SESSION_t psEntity)
         {
             // SESSION_t.@null converts to null. Other handles get a fresh wrapper.
-            return (int)psEntity != (int)SESSION_t.@null ? new Session((int)psEntity) : null;
+            return psEntity != SESSION_t.@null ? new Session(psEntity) : null;
         }
         public static implicit operator SESSION_t(Session entity)
         {

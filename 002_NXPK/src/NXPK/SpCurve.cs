@@ -10,7 +10,7 @@ namespace NXPK
         public static implicit operator SpCurve(SPCURVE_t psEntity)
         {
             // SPCURVE_t.@null maps to null, so callers must null-check the result of a conversion.
-            return (int)psEntity != (int)SPCURVE_t.@null ? new SpCurve((int)psEntity) : null;
+            return psEntity != SPCURVE_t.@null ? new SpCurve(psEntity) : null;
         }
         public static implicit operator SPCURVE_t(SpCurve entity)
         {

@@ -70,7 +70,7 @@ namespace NXPK
         public static implicit operator Sphere(PK.SPHERE_t psEntity)
         {
             // Null maps to null; a non-null tag is wrapped without a class check.
-            return psEntity != PK.SPHERE_t.@null ? new Sphere(psEntity) : (Sphere)null;
+            return psEntity != PK.SPHERE_t.@null ? new Sphere(psEntity) : null;
         }
 
         #endregion

@@ -14,7 +14,7 @@ namespace NXPK
         {
             // Each non-null tag yields a new TrCurve. Equality relies on Tag and the exact runtime
             // type.
-            return (int)psEntity != (int)TRCURVE_t.@null ? new TrCurve((int)psEntity) : null;
+            return psEntity != TRCURVE_t.@null ? new TrCurve(psEntity) : null;
         }
         public static implicit operator TRCURVE_t(TrCurve entity)
         {

@@ -10,7 +10,7 @@ namespace NXPK
         public static implicit operator Transf(TRANSF_t psEntity)
         {
             // Returns null for TRANSF_t.@null. Otherwise a new Transf is made on each call.
-            return (int)psEntity != (int)TRANSF_t.@null ? new Transf((int)psEntity) : null;
+            return psEntity != TRANSF_t.@null ? new Transf(psEntity) : null;
         }
         public static implicit operator TRANSF_t(Transf entity)
         {

@@ -19,12 +19,12 @@ namespace NXPK
 			{
 				unsafe
 				{
-					int pos;
+					int nFaces;
 					PK.FACE_t* facesPtr;
-					PK.ERROR.code_t err = PK.VERTEX.ask_faces(Tag, &pos, &facesPtr);
+					PK.ERROR.code_t err = PK.VERTEX.ask_faces(Tag, &nFaces, &facesPtr);
 					PKException.TryCreate(err);
 					// The face buffer is kernel-allocated and freed once copied.
-					return Face.GetArrayFromPtr(facesPtr, pos, true);
+					return Face.GetArrayFromPtr(facesPtr, nFaces, true);
 				}
 			}
 		}
