@@ -12,7 +12,7 @@ Namespace ADODB
 Public Class Recordset
 	Private _table As DataTable
 	Private _schema As DataTable
-	Private _source As String
+	Private _tableName As String
 	Private _rows As New List(Of DataRow)
 	Private ReadOnly _rowids As New Dictionary(Of DataRow, Object)
 	Private _position As Integer
@@ -23,12 +23,12 @@ Public Class Recordset
 	Public Sub Open(Source As String, Optional ActiveConnection As Object = Nothing, Optional CursorType As Integer = -1,
 	 Optional LockType As Integer = -1)
 		Dim from = Regex.Match(Source, "\bFROM\s+(\[[^\]]+\]|[^\s;,()]+)(\s+(AS\s+)?\w+)?\s*(,)?", RegexOptions.IgnoreCase)
-		_source = from.Groups(1).Value
+		_tableName = from.Groups(1).Value
 		' From one table, with or without an alias, each row comes with its rowid, read as the first
 		' column and kept aside; a join, a second table or a compound SELECT is read without.
 		Dim keyed = Regex.IsMatch(Source, "^\s*SELECT\s+(?!DISTINCT\b)", RegexOptions.IgnoreCase) AndAlso Not from.Groups(4).Success AndAlso
 		 Not Regex.IsMatch(Source, "\b(JOIN|UNION|INTERSECT|EXCEPT)\b", RegexOptions.IgnoreCase) AndAlso "table".Equals(
-		 Me.ActiveConnection.Command("SELECT type FROM sqlite_master WHERE name = ? COLLATE NOCASE", _source.Trim("["c, "]"c)).ExecuteScalar())
+		 Me.ActiveConnection.Command("SELECT type FROM sqlite_master WHERE name = ? COLLATE NOCASE", _tableName.Trim("["c, "]"c)).ExecuteScalar())
 		Dim first = If(keyed, 1, 0)
 		Using reader = Me.ActiveConnection.Command(If(keyed, Regex.Replace(Source, "^\s*SELECT\s", "SELECT _rowid_, ", RegexOptions.IgnoreCase), Source)).ExecuteReader()
 			If reader.FieldCount = 0 Then Return
@@ -205,12 +205,12 @@ Public Class Recordset
 		If row.RowState = DataRowState.Added Then
 			Dim given = columns.Where(Function(c) row(c) IsNot DBNull.Value).ToList()
 			Dim values = given.Select(Function(c) row(c)).ToArray()
-			Execute(If(given.Count = 0, "INSERT INTO " & _source & " DEFAULT VALUES",
-			 "INSERT INTO " & _source & " (" & String.Join(", ", given.Select(Function(c) "[" & c.ColumnName & "]")) &
+			Execute(If(given.Count = 0, "INSERT INTO " & _tableName & " DEFAULT VALUES",
+			 "INSERT INTO " & _tableName & " (" & String.Join(", ", given.Select(Function(c) "[" & c.ColumnName & "]")) &
 			 ") VALUES (" & String.Join(", ", given.Select(Function(c) "?")) & ")"), values)
 			Dim read(columns.Count()) As Object
 			Using reader = ActiveConnection.Command("SELECT _rowid_, " & String.Join(", ", columns.Select(Function(c) "[" & c.ColumnName & "]")) &
-			 " FROM " & _source & " WHERE _rowid_ = last_insert_rowid()").ExecuteReader()
+			 " FROM " & _tableName & " WHERE _rowid_ = last_insert_rowid()").ExecuteReader()
 				reader.Read()
 				reader.GetValues(read)
 			End Using
@@ -219,7 +219,7 @@ Public Class Recordset
 		ElseIf row.RowState = DataRowState.Modified Then
 			Dim changed = columns.Where(Function(c) Not row(c).Equals(row(c, DataRowVersion.Original))).ToList()
 			If changed.Count > 0 Then
-				Execute("UPDATE " & _source & " SET " & String.Join(", ", changed.Select(Function(c) "[" & c.ColumnName & "] = ?")) &
+				Execute("UPDATE " & _tableName & " SET " & String.Join(", ", changed.Select(Function(c) "[" & c.ColumnName & "] = ?")) &
 				 " WHERE _rowid_ = ?", changed.Select(Function(c) row(c)).Concat({_rowids(row)}).ToArray())
 			End If
 		End If
@@ -228,7 +228,7 @@ Public Class Recordset
 
 	Public Sub Delete(AffectRecords As Integer)
 		Dim row = Current
-		If row.RowState <> DataRowState.Added Then Execute("DELETE FROM " & _source & " WHERE _rowid_ = ?", {_rowids(row)})
+		If row.RowState <> DataRowState.Added Then Execute("DELETE FROM " & _tableName & " WHERE _rowid_ = ?", {_rowids(row)})
 		row.Delete()
 		row.AcceptChanges()
 	End Sub

@@ -276,7 +276,7 @@ Public MustInherit Class Colored
     End Property
 
     Private Shared Function Distance(a As Integer, b As Integer) As Integer
-        Return Enumerable.Range(0, 3).Sum(Function(i) CInt(((a >> 8 * i) And 255) - ((b >> 8 * i) And 255)) ^ 2)
+        Return Enumerable.Range(0, 3).Sum(Function(i) (((a >> 8 * i) And 255) - ((b >> 8 * i) And 255)) ^ 2)
     End Function
 
     ' Excel counts dark 1, light 1, dark 2, light 2, accents from 1; XLThemeColor counts light 1, dark 1,

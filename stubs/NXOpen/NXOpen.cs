@@ -113,7 +113,7 @@ namespace NXOpen.Utilities
 
         private static Tag Add(int psTag)
         {
-            var tag = (Tag)(uint)(objects.Count + 1);
+            var tag = (Tag)(objects.Count + 1);
             objects.Add(tag, new TaggedObject(tag, psTag));
             objectOfPsTag.Add(psTag, tag);
             return tag;
